@@ -1,0 +1,63 @@
+Imports System.Runtime.InteropServices
+Imports com.sap.bi.et.communication
+Imports com.sap.bi.et.common.BExObjects
+Friend Class DeleteQuestionForm
+	Inherits System.Windows.Forms.Form
+
+    Private pGlobalData As BExGlobal
+    Private pOKCode As Short
+
+    Public Property GlobalData() As BExGlobal
+        Get
+            Return pGlobalData
+        End Get
+        Set(ByVal Value As BExGlobal)
+            pGlobalData = Value
+        End Set
+    End Property
+
+    Public ReadOnly Property OKCode() As Short
+        Get
+            Return pOKCode
+        End Get
+    End Property
+    ''' <summary>
+    ''' Enter also lands here, because the designer makes cmdCancel the AcceptButton.
+    ''' </summary>
+    Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
+        pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
+        ' The form is hidden, not closed, so the caller can still read OKCode and the radio
+        ' buttons. Closing from the title bar sets no code and leaves the previous one.
+        Me.Hide()
+        ' Lets pending window messages run before control goes back to the caller.
+        System.Windows.Forms.Application.DoEvents()
+    End Sub
+
+    Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
+        pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
+        Me.Hide()
+        System.Windows.Forms.Application.DoEvents()
+    End Sub
+
+    Private Sub DeleteQuestionForm_Activated(ByVal iEventSender As Object, ByVal iEventArgs As System.EventArgs) Handles MyBase.Activated
+        ' Sets the caption again on every activation, not only at Load.
+        Me.Text = BExTextPool.R3Text("ID_OS30_CAP_DELETE", "Delete")
+
+    End Sub
+
+	Private Sub DeleteQuestionForm_Load(ByVal iEventSender As Object, ByVal iEventArgs As System.EventArgs) Handles MyBase.Load
+        Me.Text = BExTextPool.R3Text("ID_OS30_CAP_DELETE", "Delete")
+        cmdOK.Text = BExTextPool.R3Text("ID_OS30_CMD_GO", "Ok")
+        cmdCancel.Text = BExTextPool.R3Text("ID_OS30_CMD_CANCEL", "Cancel")
+        rdbDeleteCompletely.Text = BExTextPool.R3Text("ID_OS30_RDB_COMPLETELY", "Delete Object")
+        rdbDeleteFromRole.Text = BExTextPool.R3Text("ID_OS30_RDB_FROM_ROLE", "Delete only the reference in your role/favorite")
+	End Sub
+
+    Private Sub DeleteQuestionForm_Closing(ByVal iEventSender As Object, ByVal cEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+
+        cEventArgs.Cancel = cEventArgs.Cancel
+
+
+    End Sub
+
+End Class

@@ -1,0 +1,69 @@
+Option Explicit On
+
+Imports System.Windows.Forms
+Imports System.ComponentModel
+Imports com.sap.bi.et.Communication
+Friend Class FolderNameForm
+	Inherits System.Windows.Forms.Form
+	
+	Private pGlobalData As BExGlobal
+	''' <summary>
+	''' Set to 0 by OK and 1 by Cancel.
+	''' </summary>
+	Private pOKCode As Short 'Contains the code for the button pressed by the user
+	
+	Public Property GlobalData() As BExGlobal
+		Get
+			GlobalData = pGlobalData
+		End Get
+		Set(ByVal New_GlobalData As BExGlobal)
+			pGlobalData = New_GlobalData
+		End Set
+	End Property
+	Public ReadOnly Property OKCode() As Short
+		Get
+			OKCode = pOKCode
+		End Get
+	End Property
+	
+	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
+		
+		pOKCode = 1
+		' Hiding rather than closing leaves the form undisposed, so OKCode and ctlFolderName stay
+		' readable afterwards.
+		Me.Hide()
+		Application.DoEvents()
+		
+	End Sub
+	
+	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
+		
+		Dim Response As MsgBoxResult
+		
+		'Verify if user has entered a Folder name
+		If Trim(ctlFolderName.Text) = "" Then
+			' A name of only spaces counts as empty, so the dialog stays open and OKCode keeps its
+			' previous value.
+			MsgBox(BExTextPool.R3Text("ID_OS30_NO_FOLDER_NAME", "Enter a folder name"), MsgBoxStyle.OkOnly, BExTextPool.R3Text("ID_OS30_INPUT_CREATE_FOLDER", "Create New Folder"))
+			Exit Sub
+		End If
+		
+		pOKCode = 0
+		Me.Hide()
+		Application.DoEvents()
+		
+	End Sub
+	
+	Private Sub FolderNameForm_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        ' These captions replace the designer texts at load, keyed by text-pool IDs.
+        Me.Text = BExTextPool.R3Text("ID_OS30_INPUT_CREATE_FOLDER", "Create New Folder")
+        lblFolderCreate.Text = BExTextPool.R3Text("ID_OS30_INPUT_FOLDER_NAME", "Folder name")
+        cmdOK.Text = BExTextPool.R3Text("ID_OS30_CMD_GO", "Ok")
+        cmdCancel.Text = BExTextPool.R3Text("ID_OS30_CMD_CANCEL", "Cancel")
+	End Sub
+
+	Private Sub FolderNameForm_Closing(ByVal eventSender As Object, ByVal iEventArgs As CancelEventArgs) Handles MyBase.Closing
+		Dim Cancel As System.Boolean = iEventArgs.Cancel
+		iEventArgs.Cancel = Cancel
+	End Sub
+End Class
