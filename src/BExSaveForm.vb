@@ -431,7 +431,7 @@ Partial Friend Class BExSaveForm
 		' The tree UID holds the role in its first 30 characters and the node number in the
 		' next 10. For example, characters 31 to 40 give a node such as "0000000001".
 		pSavedObject.TreeID = iTreeItem.UID 'role
-		pSavedObject.Role = Left(iTreeItem.UID, 30)
+		pSavedObject.Role = Strings.Left(iTreeItem.UID, 30)
 		pSavedObject.Node = Mid(iTreeItem.UID, 31, 10)
 		'NEW ENABLE BUTTONS CREATE AND DELETE FOLDER FOR SMALL ROLES
 		TBB_CREATE_FOLDER.Enabled = True
@@ -561,7 +561,7 @@ Partial Friend Class BExSaveForm
 		' Node "0000000001" of a role starting with "SAP_BW__FAVORITES_" (18 characters) is
 		' the favorites root. This uses the last clicked node and runs before the selection
 		' check.
-		If Left(pSavedObject.Role, 18) = "SAP_BW__FAVORITES_" And pSavedObject.Node = "0000000001" Then
+		If Strings.Left(pSavedObject.Role, 18) = "SAP_BW__FAVORITES_" And pSavedObject.Node = "0000000001" Then
 			MsgBox(BExTextPool.R3Text("ID_OS30_MSG_ROOT_DELETE", "The root node cannot be deleted"), MsgBoxStyle.OkOnly, BExTextPool.R3Text("ID_OS30_MSG_ROOT_DELETE_HEADING", "Root node cannot be deleted"))
 			Exit Sub
 		End If

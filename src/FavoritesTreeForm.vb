@@ -125,7 +125,7 @@ Partial Friend Class FavoritesTreeForm
             ' The selected key packs two fields: characters 1 to 30 are the role and characters 31
             ' to 40 the node. For a 40-character key, ROLE gets characters 1-30 and NODE 31-40. A
             ' key shorter than 31 characters gives an empty NODE.
-            .ROLE = Left(pSelectedNode.Key, 30)
+            .ROLE = Strings.Left(pSelectedNode.Key, 30)
             .NODE = Mid(pSelectedNode.Key, 31, 10)
             .TEXT = lFolderName
         End With
@@ -352,7 +352,7 @@ Partial Friend Class FavoritesTreeForm
         NodeProperties = New RZX2.RZX2_IPAR_NODE_PROPERTIES
         With NodeProperties
             .MODE = "D"
-            .ROLE = Left(pSelectedNode.Key, 30)
+            .ROLE = Strings.Left(pSelectedNode.Key, 30)
             .NODE = Mid(pSelectedNode.Key, 31, 10)
         End With
         lIMP_NodeProperties.Add(NodeProperties)

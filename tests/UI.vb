@@ -1,0 +1,106 @@
+' Drives the dialogs as a user would: a timer plays the steps while the dialog blocks.
+Imports System.Reflection
+Imports com.sap.bi.et.common.BExTree
+Imports com.sap.bi.et.Communication
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Friend Module UI
+    ''' <summary>A fresh server from the sample data.</summary>
+    Sub NewServer()
+        CommunicationFactory.RZX2 = New RZX2rfc
+    End Sub
+
+    ''' <summary>Runs iBlocking while the steps run in turn; a step returns True once it is done.</summary>
+    Sub Drive(ByVal iBlocking As Action, ByVal ParamArray iSteps() As Func(Of Boolean))
+        Dim lIndex, lTicks As Integer
+        Dim lError As Exception = Nothing
+        Dim lTimer As New Timer With {.Interval = 50}
+        AddHandler lTimer.Tick,
+            Sub()
+                lTimer.Stop()
+                Try
+                    lTicks += 1
+                    If lTicks > 100 Then Throw New TimeoutException("step " & lIndex & " never happened")
+                    If iSteps(lIndex)() Then lIndex += 1 : lTicks = 0
+                Catch ex As Exception
+                    lError = ex
+                    For Each lForm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                        lForm.Close()
+                    Next
+                    Return
+                End Try
+                If lIndex < iSteps.Length Then lTimer.Start()
+            End Sub
+        lTimer.Start()
+        iBlocking()
+        lTimer.Stop()
+        If lError IsNot Nothing Then Throw New Exception("step " & lIndex & ": " & lError.Message, lError)
+        Assert.Equal(iSteps.Length, lIndex)
+    End Sub
+
+    Function Shown(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T).LastOrDefault(Function(f) f.Visible)
+    End Function
+
+    ''' <summary>The text of the message box on screen, or Nothing.</summary>
+    Function MessageText() As String
+        Dim lBox As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.GetType.Name = "MessageBoxForm" And f.Visible)
+        If lBox Is Nothing Then Return Nothing
+        Return CStr(lBox.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(lBox))
+    End Function
+
+    ''' <summary>Clicks a button of the message box on screen; False while there is none.</summary>
+    Function Answer(ByVal iButton As String) As Boolean
+        For Each lForm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            If lForm.GetType.Name = "MessageBoxForm" And lForm.Visible Then
+                lForm.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = iButton).PerformClick()
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+    Sub Invoke(ByVal iTarget As Object, ByVal iMethod As String, ByVal iArgs As Object)
+        iTarget.GetType.GetMethod(iMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(iTarget, New Object() {iArgs})
+    End Sub
+
+    ''' <summary>A left click selects the node, then clicks it; a right click asks for the menu.</summary>
+    Sub ClickNode(ByVal iNode As IBExTreeNode, Optional ByVal iButton As MouseButtons = MouseButtons.Left)
+        Dim lNode As TreeNode = iNode
+        If iButton = MouseButtons.Left Then
+            lNode.TreeView.SelectedNode = lNode
+            Invoke(lNode.TreeView, "OnAfterSelect", New TreeViewEventArgs(lNode, TreeViewAction.ByMouse))
+        End If
+        Invoke(lNode.TreeView, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(lNode, iButton, 1, 0, 0))
+    End Sub
+
+    Sub DoubleClickNode(ByVal iNode As IBExTreeNode)
+        ClickNode(iNode)
+        Invoke(DirectCast(iNode, TreeNode).TreeView, "OnNodeMouseDoubleClick", New TreeNodeMouseClickEventArgs(iNode, MouseButtons.Left, 2, 0, 0))
+    End Sub
+
+    ''' <summary>Clicks a toolbar button; a toggle button changes its state first.</summary>
+    Sub ClickTool(ByVal iButton As ToolBarButton)
+        If iButton.Style = ToolBarButtonStyle.ToggleButton Then iButton.Pushed = Not iButton.Pushed
+        Invoke(iButton.Parent, "OnButtonClick", New ToolBarButtonClickEventArgs(iButton))
+    End Sub
+
+    ''' <summary>The node whose text starts with iText among the nodes of a tree.</summary>
+    Function NodeOf(ByVal iTree As TreeView, ByVal iText As String) As IBExTreeNode
+        Return AllNodes(iTree.Nodes).FirstOrDefault(Function(n) n.Text.StartsWith(iText))
+    End Function
+
+    Function AllNodes(ByVal iNodes As TreeNodeCollection) As List(Of IBExTreeNode)
+        Dim lNodes As New List(Of IBExTreeNode)
+        For Each lNode As TreeNode In iNodes
+            If TypeOf lNode Is IBExTreeNode Then lNodes.Add(lNode)
+            lNodes.AddRange(AllNodes(lNode.Nodes))
+        Next
+        Return lNodes
+    End Function
+
+    Function Texts(ByVal iTree As TreeView) As String()
+        Return AllNodes(iTree.Nodes).ConvertAll(Function(n) n.Text).ToArray()
+    End Function
+End Module
