@@ -129,7 +129,7 @@ Friend Class BExButtonBar
         For Index = 0 To 3
             ' Every button is reset first, so at most the buttons whose tag equals iID stay
             ' highlighted.
-            cmdButton(Index).BackColor = ColorTranslator.FromOle(&H8000000F)
+            cmdButton(Index).BackColor = SystemColors.Control
             If CStr(cmdButton(Index).Tag) = iID Then _
             cmdButton(Index).BackColor = ColorTranslator.FromOle(&HE0E0E0)
         Next
