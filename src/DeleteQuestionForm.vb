@@ -26,16 +26,17 @@ Friend Class DeleteQuestionForm
     ''' </summary>
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
         pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
-        ' The form is hidden, not closed, so the caller can still read OKCode and the radio
-        ' buttons. Closing from the title bar sets no code and leaves the previous one.
-        Me.Hide()
+        ' Closing a modal dialog only hides it (Mono leaves the caller disabled after Hide), so the
+        ' caller can still read OKCode and the radio buttons. Closing from the title bar sets no
+        ' code and leaves the previous one.
+        Me.Close()
         ' Lets pending window messages run before control goes back to the caller.
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
         pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
-        Me.Hide()
+        Me.Close()
         System.Windows.Forms.Application.DoEvents()
     End Sub
 

@@ -29,9 +29,9 @@ Friend Class FolderNameForm
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
 		
 		pOKCode = 1
-		' Hiding rather than closing leaves the form undisposed, so OKCode and ctlFolderName stay
-		' readable afterwards.
-		Me.Hide()
+		' Closing a modal dialog leaves the form undisposed, so OKCode and ctlFolderName stay
+		' readable afterwards (Mono leaves the caller disabled after Hide).
+		Me.Close()
 		Application.DoEvents()
 		
 	End Sub
@@ -49,7 +49,7 @@ Friend Class FolderNameForm
 		End If
 		
 		pOKCode = 0
-		Me.Hide()
+		Me.Close()
 		Application.DoEvents()
 		
 	End Sub
