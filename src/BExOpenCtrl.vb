@@ -1024,7 +1024,7 @@ Friend Class BExOpenCtrl
         '****************************************************************************************************
         'Node Double Clicked - Same as ok for History tab
         '****************************************************************************************************
-        ocxTree_NodeClick(0, iArgs.Node)
+        ocxTree_NodeDblClick(0, iArgs.Node)
     End Sub
 
     Private Sub ocxTree_1_NodeDblClick(ByVal sender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree1.NodeDblClick
@@ -2284,9 +2284,10 @@ Friend Class BExOpenCtrl
         End If
     End Sub
 
-    Public Sub CreateNewFavorite()
+    Public Sub CreateNewFavorite(Optional ByVal iRoleItem As Boolean = False)
         '****************************************************************************************************
         ' This subroutine creates a query favorite link depending on enhancement parameter setting.
+        ' With iRoleItem the link goes into a role picked from the user's roles instead.
         '****************************************************************************************************
         Dim eNumber As Integer
         Dim eActiveObjects As com.sap.bi.et.Communication.RZX2.RSZW_EPAR_OOBJGETTable
@@ -2300,7 +2301,8 @@ Friend Class BExOpenCtrl
         Dim lRSZW_IPAR_OOBJGET As com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
         Dim itObjects As com.sap.bi.et.Communication.RZX2.RSZW_TREENODESTable
         Dim lSAP_GUID As String
-        Dim lFavoritesTree As FavoritesTreeForm
+        Dim lFavoritesTree As Object
+        Dim lRolesTree As RolesTreeForm
 
         itObject = New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGETTable
         itIparProp = New com.sap.bi.et.Communication.RZX2.RZX2_IPAR_NODE_PROPERTIESTable
@@ -2316,7 +2318,7 @@ Friend Class BExOpenCtrl
         ' Read the Favorites Tree
         '-------------------------
         lRSZW_IPAR_OOBJGET = New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
-        lRSZW_IPAR_OOBJGET.OBJVIEW = "02"
+        lRSZW_IPAR_OOBJGET.OBJVIEW = IIf(iRoleItem, "04", "02")
         lRSZW_IPAR_OOBJGET.OBJTYPE = pObjectType
         lRSZW_IPAR_OOBJGET.OPEN_MODE = """"
         itObject.Add(lRSZW_IPAR_OOBJGET)
@@ -2335,11 +2337,19 @@ Friend Class BExOpenCtrl
         interruptedByServer = False
 
 
-        ' The favorites change in this method, so the cached tree is marked stale and reloads
-        ' on the next visit.
-        pFavoritesLoaded = False
-
-        lFavoritesTree = New FavoritesTreeForm
+        ' The favorites (or roles) change in this method, so the cached tree is marked stale and
+        ' reloads on the next visit.
+        If iRoleItem Then
+            pRolesLoaded = False
+            lRolesTree = New RolesTreeForm
+            lRolesTree.ObjectType = pObjectType
+            lRolesTree.OpenMode = pOpenMode
+            lRolesTree.ShowChangeableOnly = pShowChangeableOnly
+            lFavoritesTree = lRolesTree
+        Else
+            pFavoritesLoaded = False
+            lFavoritesTree = New FavoritesTreeForm
+        End If
         lFavoritesTree.Init(etNodes)
         lFavoritesTree.ShowDialog()
 

@@ -276,7 +276,7 @@ Partial Friend Class BExOpenForm
 
 
     Private Sub BExOpenForm_Paint(ByVal iEventSender As Object, ByVal iEventArgs As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
-        ' Resize hides the toolbar; each paint shows it again.
+        ' Each paint shows the toolbar again.
         ocxToolbar.Visible = True
     End Sub
 
@@ -310,7 +310,6 @@ Partial Friend Class BExOpenForm
             Me.Height = gcMinHeight
         End If
 
-        ocxToolbar.Visible = False
         'Segment 1
         sLeft = 0
         [sTop] = gcBorderWidth
@@ -392,9 +391,9 @@ Partial Friend Class BExOpenForm
         Else
         End If
         If ctlSearchTxt.Visible = False Then
-            cmdCancel.Top = 200
+            cmdCancel.Top = 40
         Else
-            cmdCancel.Top = 600
+            cmdCancel.Top = 40
 
         End If
     End Sub
@@ -602,7 +601,7 @@ Partial Friend Class BExOpenForm
                 ctlSearchTxt.Text = ""
                 If bCreateFavoritePossible Then
                     TBB_SHOW_TECHNAME.Pushed = True
-                    ocxOpenCtrl.SwitchTechname(False)
+                    ocxOpenCtrl.SwitchTechname(True)
                 End If
 
                 InitSelectedItem()
@@ -628,6 +627,8 @@ Partial Friend Class BExOpenForm
             End If
         ElseIf iEventArgs.Button Is TBB_NEW_FAVORITE Then
             ocxOpenCtrl.CreateNewFavorite()
+        ElseIf iEventArgs.Button Is TBB_NEW_ROLE_ITEM Then
+            ocxOpenCtrl.CreateNewFavorite(True)
         End If
     End Sub
 

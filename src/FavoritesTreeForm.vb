@@ -56,10 +56,10 @@ Partial Friend Class FavoritesTreeForm
         ByVal eventArgs As System.EventArgs) _
         Handles cmdCancel.Click
 
-        ' Hide rather than Close keeps the form alive, so the caller can still read OKCode and
-        ' SelectedNodeUID.
+        ' Closing a modal dialog keeps the form alive, so the caller can still read OKCode and
+        ' SelectedNodeUID (Mono leaves the caller disabled after Hide).
         pOKCode = 1
-        Hide()
+        Close()
         System.Windows.Forms.Application.DoEvents()
 
     End Sub
@@ -74,7 +74,7 @@ Partial Friend Class FavoritesTreeForm
                 Handles cmdOK.Click
 
         pOKCode = 0
-        Hide()
+        Close()
         System.Windows.Forms.Application.DoEvents()
 
     End Sub
@@ -194,6 +194,10 @@ Partial Friend Class FavoritesTreeForm
         End If
 
     End Sub
+    Private Sub FavoritesTree_0_SelChange(ByVal sender As Object, ByVal iArgs As IBExTreeItemEventArgs) Handles FavoritesTree.SelChange
+        FavoritesTree_SelChange(iArgs.Node, iArgs.ItemIndex)
+    End Sub
+
     Private Sub FavoritesTree_SelChange(ByVal iNode As IBExTreeNode, ByVal index As Integer)
 
         ' When the argument is the tree itself rather than a node, fall back to selecting the
@@ -283,10 +287,10 @@ Partial Friend Class FavoritesTreeForm
             End If
         Next
 
-        ' Nodes are indexed from 1. This needs at least one root folder to have been added from
-        ' iNodes.
-        CType(FavoritesTree.Nodes.Item(1), IBExTreeNode).Selected = True
-        FavoritesTree.Nodes.Item(1).EnsureVisible()
+        ' Nodes are indexed from 0 and NodesI from 1. This needs at least one root folder to have
+        ' been added from iNodes.
+        CType(FavoritesTree.Nodes.Item(0), IBExTreeNode).Selected = True
+        FavoritesTree.Nodes.Item(0).EnsureVisible()
         FavoritesTree_SelChange(FavoritesTree.NodesI(1), 0)
         FavoritesTree.ScreenUpdate = True
 

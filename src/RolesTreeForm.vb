@@ -8,8 +8,8 @@ Imports com.sap.bi.et.component
 
 ''' <summary>
 ''' Dialog for picking a role folder. The caller sets the write-only properties, calls Init, shows
-''' the form, then reads OKCode and SelectedNodeUID. OK and Cancel only hide the form, so it stays
-''' alive for those reads.
+''' the form, then reads OKCode and SelectedNodeUID. OK and Cancel close the modal form, which only
+''' hides it, so it stays alive for those reads.
 ''' </summary>
 Friend Class RolesTreeForm
 
@@ -20,6 +20,7 @@ Friend Class RolesTreeForm
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
+        InitTree()
 
     End Sub
 
@@ -93,14 +94,14 @@ Friend Class RolesTreeForm
 #End Region
 
     ''' <summary>
-    ''' Resets the cursor in case an expand left the wait cursor on. DoEvents lets the hide take
+    ''' Resets the cursor in case an expand left the wait cursor on. DoEvents lets the close take
     ''' effect before the caller resumes.
     ''' </summary>
     Private Sub cmdOK_Click(ByVal iEventSender As Object, ByVal iEventArgs As EventArgs) Handles cmdOK.Click
 
         Wait(False)
         pOKCode = 0
-        Me.Hide()
+        Me.Close()
         System.Windows.Forms.Application.DoEvents()
 
     End Sub
@@ -109,7 +110,7 @@ Friend Class RolesTreeForm
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
 
         pOKCode = 1
-        Me.Hide()
+        Me.Close()
         System.Windows.Forms.Application.DoEvents()
 
     End Sub
@@ -238,6 +239,10 @@ Friend Class RolesTreeForm
     ''' When the event passes the tree itself instead of a node, the node at index 1 is selected
     ''' instead. This keeps pSelectedNode always a node.
     ''' </summary>
+    Private Sub RolesTree_0_SelChange(ByVal sender As Object, ByVal iArgs As IBExTreeItemEventArgs) Handles RolesTree.SelChange
+        RolesTree_SelChange(iArgs.Node, iArgs.ItemIndex)
+    End Sub
+
     Private Sub RolesTree_SelChange(ByVal iNode As IBExTreeNode, ByVal index As Integer)
         If TypeName(iNode) = "SAPTableTree" Then
             RolesTree.NodesI(1).Selected = True

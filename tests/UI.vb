@@ -14,30 +14,57 @@ Friend Module UI
     ''' <summary>Runs iBlocking while the steps run in turn; a step returns True once it is done.</summary>
     Sub Drive(ByVal iBlocking As Action, ByVal ParamArray iSteps() As Func(Of Boolean))
         Dim lIndex, lTicks As Integer
+        Dim lDone As Boolean
         Dim lError As Exception = Nothing
-        Dim lTimer As New Timer With {.Interval = 50}
-        AddHandler lTimer.Tick,
-            Sub()
-                lTimer.Stop()
-                Try
-                    lTicks += 1
-                    If lTicks > 100 Then Throw New TimeoutException("step " & lIndex & " never happened")
-                    If iSteps(lIndex)() Then lIndex += 1 : lTicks = 0
-                Catch ex As Exception
-                    lError = ex
-                    For Each lForm As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                        lForm.Close()
-                    Next
-                    Return
-                End Try
-                If lIndex < iSteps.Length Then lTimer.Start()
-            End Sub
-        lTimer.Start()
+        Dim lActive As New Stack(Of Integer)
+        Dim lStart As Action = Nothing
+        ' Each tick starts the next timer before its step, so while a step waits on a modal
+        ' dialog or message box that it opened, the next steps can answer it; otherwise a step
+        ' waits for the one before it to finish.
+        lStart = Sub()
+                     Dim lTimer As New Timer With {.Interval = 50}
+                     AddHandler lTimer.Tick,
+                         Sub()
+                             lTimer.Stop()
+                             If lDone Then Return
+                             lStart()
+                             lTicks += 1
+                             If lError Is Nothing And lTicks > 100 Then lError = New TimeoutException(If(lIndex < iSteps.Length, "step " & lIndex & " never happened", "the dialog stayed open"))
+                             If lError IsNot Nothing Then
+                                 For Each lForm As Form In Application.OpenForms.Cast(Of Form).Reverse().ToArray()
+                                     lForm.Close()
+                                 Next
+                                 Return
+                             End If
+                             If lIndex >= iSteps.Length OrElse (lActive.Count > 0 AndAlso lActive.Peek() >= ModalCount() AndAlso Not mInMenu) Then Return
+                             Dim lStep As Integer = lIndex
+                             lActive.Push(ModalCount())
+                             lIndex += 1
+                             Try
+                                 If iSteps(lStep)() Then
+                                     lTicks = 0
+                                 ElseIf lIndex = lStep + 1 Then
+                                     lIndex = lStep
+                                 End If
+                             Catch ex As Exception
+                                 lError = New Exception("step " & lStep & ": " & ex.Message, ex)
+                             End Try
+                             lActive.Pop()
+                         End Sub
+                     lTimer.Start()
+                 End Sub
+        lStart()
         iBlocking()
-        lTimer.Stop()
-        If lError IsNot Nothing Then Throw New Exception("step " & lIndex & ": " & lError.Message, lError)
+        lDone = True
+        If lError IsNot Nothing Then Throw lError
         Assert.Equal(iSteps.Length, lIndex)
     End Sub
+
+    Private mInMenu As Boolean
+
+    Private Function ModalCount() As Integer
+        Return Application.OpenForms.Cast(Of Form).Count(Function(f) f.Visible And f.Modal)
+    End Function
 
     Function Shown(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T).LastOrDefault(Function(f) f.Visible)
@@ -72,7 +99,19 @@ Friend Module UI
             lNode.TreeView.SelectedNode = lNode
             Invoke(lNode.TreeView, "OnAfterSelect", New TreeViewEventArgs(lNode, TreeViewAction.ByMouse))
         End If
-        Invoke(lNode.TreeView, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(lNode, iButton, 1, 0, 0))
+        mInMenu = iButton = MouseButtons.Right
+        Try
+            Invoke(lNode.TreeView, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(lNode, iButton, 1, 0, 0))
+        Finally
+            mInMenu = False
+        End Try
+    End Sub
+
+    ''' <summary>Picks an entry of the context menu on screen: the menu closes, then the entry acts.</summary>
+    Sub ChooseMenuItem(ByVal iMenu As ContextMenu, ByVal iItem As MenuItem)
+        Dim lTracker As Object = GetType(Menu).GetProperty("Tracker", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(iMenu)
+        lTracker.GetType.GetMethod("Deactivate", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance, Nothing, Type.EmptyTypes, Nothing).Invoke(lTracker, Nothing)
+        iItem.PerformClick()
     End Sub
 
     Sub DoubleClickNode(ByVal iNode As IBExTreeNode)
