@@ -244,9 +244,9 @@ Partial Friend Class BExSaveForm
 		If Trim(ctlDescription.Text) = Nothing Then
 			cmdSave.Enabled = False
 		Else
-			' A technical name is required only while its box is visible, so CR, WB and MA
-			' need just a description.
-			If Not ctlTechname.Visible Or Trim(ctlTechname.Text) <> Nothing Then
+			' A technical name is required only where init shows its box, so CR, WB and MA
+			' need just a description. (Visible reads False until the form is shown.)
+			If pDisableInput Or pObjectType = "CR" Or pObjectType = "WB" Or pObjectType = "MA" Or Trim(ctlTechname.Text) <> Nothing Then
 				cmdSave.Enabled = True
 			Else
 				cmdSave.Enabled = False
@@ -256,6 +256,12 @@ Partial Friend Class BExSaveForm
 
 	Private Sub ctlTechname_ComboboxClicked()
 		ctlTechname_Change()
+	End Sub
+
+	Private Sub ctlTechname_KeyPressed(ByVal iEventSender As Object, ByVal iEventArgs As KeyPressEventArgs) Handles ctlTechname.KeyPress
+		Dim lKeyAscii As Short = Asc(iEventArgs.KeyChar)
+		ctlTechname_KeyPress(lKeyAscii)
+		If lKeyAscii = 0 Then iEventArgs.Handled = True Else iEventArgs.KeyChar = Chr(lKeyAscii)
 	End Sub
 
 	Private Sub ctlTechname_KeyPress(ByRef KeyAscii As Short)
@@ -272,7 +278,7 @@ Partial Friend Class BExSaveForm
 		lContinue = KeyAscii >= 65 And KeyAscii <= 90 Or _
 		            KeyAscii >= 65 And KeyAscii <= 90 Or _
 		            KeyAscii >= 97 And KeyAscii <= 122 Or _
-		            KeyAscii >= 47 And KeyAscii <= 57 Or _
+		            KeyAscii >= 48 And KeyAscii <= 57 Or _
 		            KeyAscii = 8 Or _
 		            KeyAscii = 3 Or _
 		            KeyAscii = 95
@@ -292,9 +298,6 @@ Partial Friend Class BExSaveForm
 
 	Private Sub BExSaveForm_Load(ByVal iEventSender As System.Object, ByVal iEventArgs As System.EventArgs) Handles MyBase.Load
 		pOKCode = 2
-		' A new SavedObject is created on every load. Cancel, Save and Closing write to it
-		' without a Nothing check, so they rely on this step.
-		pSavedObject = New SavedObject
 		ctlTechname.RestrictionMode = BExControls.IBExBCRestriction.BExBCRestrictionMode.History
 		ctlTechname.RegKeyAppKey = "OSxxx"
 		ctlTechname.RegKeyValueKey = "TEMPL"
@@ -303,6 +306,9 @@ Partial Friend Class BExSaveForm
 
 	Public Sub init()
 		pOKCode = 2
+		' A new SavedObject is created on every init, before the first folder is selected below.
+		' Cancel, Save and Closing write to it without a Nothing check, so they rely on this step.
+		pSavedObject = New SavedObject
 		InitToolbar()
 
 		ocxOpenCtrl.Mode = False
@@ -469,6 +475,8 @@ Partial Friend Class BExSaveForm
 		Dim lResult As Boolean
 		If iEventArgs.Button Is TBB_SHOW_TECHNAME Then
 			SwitchTechname(iEventArgs.Button.Pushed)
+		ElseIf iEventArgs.Button Is TBB_SHOW_PROPERTIES Then
+			ocxOpenCtrl.ShowProperties(iEventArgs.Button.Pushed)
 		ElseIf iEventArgs.Button Is cmdSearch Then
 			ocxOpenCtrl.PerformSearch(lResult, pShowTechnames)
 
@@ -483,15 +491,8 @@ Partial Friend Class BExSaveForm
 	End Sub
 
 	Sub SwitchTechname(ByVal iValue As Boolean)
-		Dim lShowTechnames As Boolean
-		' A pushed toggle (True) hides technical names, so the tree control gets the opposite
-		' value.
-		If iValue = True Then 'hide
-			lShowTechnames = False
-		Else
-			lShowTechnames = True
-		End If
-		ocxOpenCtrl.SwitchTechname(lShowTechnames)
+		' A pushed toggle (True) shows technical names, as in the open dialog.
+		ocxOpenCtrl.SwitchTechname(iValue)
 	End Sub
 
 	Private Sub OcxOpenCtrl_ButtonClicked(ByVal iID As String, ByVal iText As String) Handles ocxOpenCtrl.ButtonClicked

@@ -310,6 +310,7 @@ Namespace com.sap.bi.et.Communication
                     Dim lRef As String = lReq.OBJID
                     If (lReq.OBJTYPE = "QU" Or lReq.OBJTYPE = "DP" Or lReq.OBJTYPE = "IC") And cProperties.Count > 0 Then lRef = cProperties(0).OBJID
                     Dim lObject As ServerObject = FindObject(lReq.OBJTYPE, lRef)
+                    If lObject Is Nothing And cProperties.Count > 0 Then lObject = FindObject(lReq.OBJTYPE, cProperties(0).OBJTECHNAME)
                     If lObject Is Nothing Then eSubRc = 4 : Return
                     cProperties.Clear()
                     AddProperties(cProperties, lObject)
