@@ -403,15 +403,18 @@ Public Class OpenDialogTests
         Assert.Contains("Sales Workbook", ServerRows("03", "WB"))
     End Sub
 
+    ''' <summary>Clicks Balance Sheet in History, then Add to Favorites or Add to Role.</summary>
+    Private Function AddFromHistory(ByVal iTo As String) As Boolean
+        If Form() Is Nothing Then Return False
+        ClickNode(NodeOf(Tree(0), "Balance Sheet"))
+        ClickTool(If(iTo = "role", Form.TBB_NEW_ROLE_ITEM, Form.TBB_NEW_FAVORITE))
+        Return True
+    End Function
+
     <Fact>
     Public Sub O9_AnObjectIsAddedToAFavoritesFolder()
         Drive(AddressOf mDialog.Run,
-              Function()
-                  If Form() Is Nothing Then Return False
-                  ClickNode(NodeOf(Tree(0), "Balance Sheet"))
-                  ClickTool(Form.TBB_NEW_FAVORITE)
-                  Return True
-              End Function,
+              Function() AddFromHistory("favorite"),
               Function()
                   Dim lFavorites = Shown(Of FavoritesTreeForm)()
                   If lFavorites Is Nothing Then Return False
@@ -431,12 +434,7 @@ Public Class OpenDialogTests
     Public Sub O9_FoldersAreCreatedAndDeletedInTheFavoritesDialog()
         Dim lFavorites As FavoritesTreeForm = Nothing
         Drive(AddressOf mDialog.Run,
-              Function()
-                  If Form() Is Nothing Then Return False
-                  ClickNode(NodeOf(Tree(0), "Balance Sheet"))
-                  ClickTool(Form.TBB_NEW_FAVORITE)
-                  Return True
-              End Function,
+              Function() AddFromHistory("favorite"),
               Function()
                   lFavorites = Shown(Of FavoritesTreeForm)()
                   If lFavorites Is Nothing Then Return False
@@ -477,12 +475,7 @@ Public Class OpenDialogTests
     <Fact>
     Public Sub O10_AnObjectIsAddedToARole()
         Drive(AddressOf mDialog.Run,
-              Function()
-                  If Form() Is Nothing Then Return False
-                  ClickNode(NodeOf(Tree(0), "Balance Sheet"))
-                  ClickTool(Form.TBB_NEW_ROLE_ITEM)
-                  Return True
-              End Function,
+              Function() AddFromHistory("role"),
               Function()
                   Dim lRoles = Shown(Of RolesTreeForm)()
                   If lRoles Is Nothing Then Return False
