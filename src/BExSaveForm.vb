@@ -329,14 +329,12 @@ Partial Friend Class BExSaveForm
 			lblDescription.Visible = False
 			ctlDescription.Visible = False
 
-			picFooter.Height = 700 'Set so that all the buttons are nicely displayed 
 		End If
 
 		' CR, WB and MA never show the technical-name input.
 		If pObjectType = "CR" Or pObjectType = "WB" Or pObjectType = "MA" Then 'always define technicalname for CR in RZX20_FM_NODE_MANIPULATION
 			lblTechname.Visible = False
 			ctlTechname.Visible = False
-			picFooter.Height = 1200
 		End If
 
 		If pObjectType = "MA" Then ' query as metadata

@@ -78,6 +78,8 @@ Public Class SaveDialogTests
                   Assert.Equal(iEnabled, Form.cmdSave.Enabled)
                   Assert.Equal(iType = "QU" And Not iDisable, Form.ctlTechname.Visible)
                   Assert.Equal(Not iDisable, Form.ctlDescription.Visible)
+                  ' The footer leaves room for the tree.
+                  Assert.True(Form.ocxOpenCtrl.Height > 200)
                   Form.cmdCancel.PerformClick()
                   Return True
               End Function)
