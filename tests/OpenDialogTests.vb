@@ -312,12 +312,6 @@ Public Class OpenDialogTests
               End Function)
     End Sub
 
-    Private Function ServerRows(ByVal iView As String, ByVal iType As String, Optional ByVal iParent As String = "") As String()
-        Dim lNodes As RZX2.RSZW_TREENODESTable = Nothing
-        CommunicationFactory.RZX2.OpenObjectsGet(0, Nothing, lNodes, Nothing, Nothing, New RZX2.RSZW_IPAR_OOBJGETTable From {New RZX2.RSZW_IPAR_OOBJGET With {.OBJVIEW = iView, .OBJTYPE = iType, .OPEN_MODE = "X", .PARENTID = iParent, .SEARCH_IN_TEXT = "X"}})
-        Return lNodes.ConvertAll(Function(n) n.OBJTEXT).ToArray()
-    End Function
-
     Private Shared ReadOnly cSalesControlling As String = "ZSALES_CONTROLLING".PadRight(30) & "0000000001"
 
     Private Function Expand(ByVal iTree As TreeView, ByVal ParamArray iFolders() As String) As Boolean

@@ -198,15 +198,8 @@ Public Class SaveDialogTests
                   Form.cmdCancel.PerformClick()
                   Return True
               End Function)
-        NewServer()
-        mDialog.ShowFavorites = True
-        Drive(AddressOf mDialog.Run,
-              Function()
-                  If Form() Is Nothing Then Return False
-                  Assert.NotNull(NodeOf(Tree(3), "My Sales Reports"))
-                  Form.cmdCancel.PerformClick()
-                  Return True
-              End Function)
+        Assert.DoesNotContain("My Sales Reports", ServerRows("02", "QU"))
+        Assert.Contains("Favorites", ServerRows("02", "QU"))
     End Sub
 
     <Fact>

@@ -70,6 +70,13 @@ Friend Module UI
         Return Application.OpenForms.Cast(Of Form).Count(Function(f) f.Visible And f.Modal)
     End Function
 
+    ''' <summary>The texts of the tree rows the server returns for a view.</summary>
+    Function ServerRows(ByVal iView As String, ByVal iType As String, Optional ByVal iParent As String = "") As String()
+        Dim lNodes As RZX2.RSZW_TREENODESTable = Nothing
+        CommunicationFactory.RZX2.OpenObjectsGet(0, Nothing, lNodes, Nothing, Nothing, New RZX2.RSZW_IPAR_OOBJGETTable From {New RZX2.RSZW_IPAR_OOBJGET With {.OBJVIEW = iView, .OBJTYPE = iType, .OPEN_MODE = "X", .PARENTID = iParent, .SEARCH_IN_TEXT = "X"}})
+        Return lNodes.ConvertAll(Function(n) n.OBJTEXT).ToArray()
+    End Function
+
     Function Shown(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T).LastOrDefault(Function(f) f.Visible)
     End Function
