@@ -19,9 +19,12 @@ Module Program
             lDialog.ShowFavorites = True
             lDialog.Run()
             Console.WriteLine("OKCode=" & lDialog.OKCode & " ClickedButton=" & lDialog.ClickedButton)
-            With lDialog.SelectedItem
-                Console.WriteLine("text=" & .text & " Techname=" & .Techname & " UID=" & .UID & " ObjectType=" & .ObjectType & " SAPGuid=" & .SAPGuid)
-            End With
+            ' Closing the dialog by the window's X leaves no selected item.
+            If lDialog.SelectedItem IsNot Nothing Then
+                With lDialog.SelectedItem
+                    Console.WriteLine("text=" & .text & " Techname=" & .Techname & " UID=" & .UID & " ObjectType=" & .ObjectType & " SAPGuid=" & .SAPGuid)
+                End With
+            End If
         Else
             Dim lDialog As New BExSaveDialog
             lDialog.ObjectType = iArgs(1)
