@@ -6,6 +6,7 @@ Partial Class BExOpenCtrl
             If Not components Is Nothing Then
                 components.Dispose()
             End If
+            If Not pSearchDlg Is Nothing Then pSearchDlg.Dispose()
         End If
         MyBase.Dispose(Disposing)
     End Sub

@@ -1933,7 +1933,10 @@ Friend Class BExOpenCtrl
                 lIntOKCode = lDeleteDialogForm.OKCode
 
                 ' OKCode 1 means cancel: nothing is deleted and no tree is reloaded.
-                If lIntOKCode = 1 Then Exit Sub
+                If lIntOKCode = 1 Then
+                    lDeleteDialogForm.Dispose()
+                    Exit Sub
+                End If
 
                 If lDeleteDialogForm.rdbDeleteCompletely.Checked Then
                     DeleteObjectCompletely(eSuccessful, False)
@@ -1941,7 +1944,7 @@ Friend Class BExOpenCtrl
                     DeleteObjectFromRoles(eSuccessful, False)
                 End If
 
-                lDeleteDialogForm.Close()
+                lDeleteDialogForm.Dispose()
             ElseIf pObjectType = "VW" Then
                 DeleteObjectCompletely(eSuccessful, True)
             Else
@@ -2355,7 +2358,7 @@ Friend Class BExOpenCtrl
 
         ' OKCode 1 means the user cancelled, and no favorite is created.
         If lFavoritesTree.OKCode = 1 Then
-            lFavoritesTree.Close() ' User cancels
+            lFavoritesTree.Dispose() ' User cancels
             Exit Sub
         End If
 
@@ -2363,6 +2366,7 @@ Friend Class BExOpenCtrl
         '--------------------------------------
         Dim lFavoriteNodeId As String
         lFavoriteNodeId = lFavoritesTree.SelectedNodeUID
+        lFavoritesTree.Dispose()
         itObject = Nothing
         eActiveObjects = Nothing
 

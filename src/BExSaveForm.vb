@@ -518,12 +518,12 @@ Partial Friend Class BExSaveForm
 		lFolderNameForm.GlobalData = pGlobalData
 		lFolderNameForm.ShowDialog()
 		lOKCode = lFolderNameForm.OKCode
+		lText = lFolderNameForm.ctlFolderName.Text
+		lFolderNameForm.Dispose()
 		' FolderNameForm reports 1 for cancel; in that case no server call is made.
 		If lOKCode = 1 Then ' cancel
 			Exit Sub
 		End If
-
-		lText = lFolderNameForm.ctlFolderName.Text
 
 		' Blocks Cancel and Save while the node is created on the server.
 		Me.ocxOpenCtrl.interruptedByServer = True

@@ -115,9 +115,10 @@ Partial Friend Class FavoritesTreeForm
         lNewFolderDialog.GlobalData = pGlobalData
         lNewFolderDialog.ShowDialog()
 
+        lFolderName = lNewFolderDialog.ctlFolderName.Text
+        lNewFolderDialog.Dispose()
         ' An OKCode of 1 from the name dialog leaves without any server call.
         If lNewFolderDialog.OKCode = 1 Then Exit Sub
-        lFolderName = lNewFolderDialog.ctlFolderName.Text
 
         NodeProperties = New RZX2.RZX2_IPAR_NODE_PROPERTIES
         With NodeProperties

@@ -28,10 +28,6 @@ Friend Module UI
                              lTimer.Stop()
                              If lDone Then Return
                              lStart()
-                             ' Mono's finalizer of an undisposed dialog lays out its disposed owner and fails.
-                             For Each lForm As Form In Application.OpenForms
-                                 GC.SuppressFinalize(lForm)
-                             Next
                              lTicks += 1
                              If lError Is Nothing And lTicks > 100 Then lError = New TimeoutException(If(lIndex < iSteps.Length, "step " & lIndex & " never happened", "the dialog stayed open"))
                              If lError IsNot Nothing Then
