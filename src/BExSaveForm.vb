@@ -538,6 +538,7 @@ Partial Friend Class BExSaveForm
 		CommunicationFactory.RZX2.NodeManipulation(lRc, lIparNodeProperties, lEparNodeProperties, lTreeNodes)
 
 		If lRc <> 0 Then
+			Call CommunicationFactory.HandleSubRc(lRc, BExTextPool.R3Text("ID_OS30_ERR_FOLDER", "Create Folder not successful"), True)
 			Me.ocxOpenCtrl.interruptedByServer = False
 			Exit Sub
 		End If
@@ -590,6 +591,7 @@ Partial Friend Class BExSaveForm
 		If lRc <> 0 Then
 			Call CommunicationFactory.HandleSubRc(lRc, BExTextPool.R3Text("ID_OS30_ERR_FOLDER_DEL", "Delete Folder not successful"), True)
 			Me.ocxOpenCtrl.interruptedByServer = False
+			Exit Sub
 		End If
 		Me.ocxOpenCtrl.interruptedByServer = False
 		ocxOpenCtrl.DeleteSelectedNode()

@@ -366,6 +366,7 @@ Partial Friend Class FavoritesTreeForm
 
         If (lRC <> 0) Then
             CommunicationFactory.HandleSubRc(lRC, Communication.BExTextPool.R3Text("ID_OS30_ERR_FOLDER_DEL", "Delete Folder not successful"), True)
+            Exit Sub
         End If
 
         DeleteNodeFrontend()

@@ -79,7 +79,7 @@ Partial Class FolderNameForm
         Me.ctlFolderName.Name = "ctlFolderName"
         Me.cmdCancel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         Me.cmdCancel.Text = "Cancel"
-        Me.AcceptButton = Me.cmdCancel
+        Me.AcceptButton = Me.cmdOK
         Me.cmdCancel.Size = New System.Drawing.Size(73, 25)
         Me.cmdCancel.Location = New System.Drawing.Point(176, 72)
         Me.cmdCancel.TabIndex = 1

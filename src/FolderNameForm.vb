@@ -8,9 +8,9 @@ Friend Class FolderNameForm
 	
 	Private pGlobalData As BExGlobal
 	''' <summary>
-	''' Set to 0 by OK and 1 by Cancel.
+	''' Set to 0 by OK and 1 by Cancel. It starts at 1, so closing the window counts as Cancel.
 	''' </summary>
-	Private pOKCode As Short 'Contains the code for the button pressed by the user
+	Private pOKCode As Short = 1 'Contains the code for the button pressed by the user
 	
 	Public Property GlobalData() As BExGlobal
 		Get

@@ -467,6 +467,28 @@ Public Class OpenDialogTests
     End Sub
 
     <Fact>
+    Public Sub O9_AFolderTheServerCannotDeleteStaysInTheFavoritesDialog()
+        Dim lFavorites As FavoritesTreeForm = Nothing
+        Drive(AddressOf mDialog.Run,
+              Function() AddFromHistory("favorite"),
+              Function()
+                  lFavorites = Shown(Of FavoritesTreeForm)()
+                  If lFavorites Is Nothing Then Return False
+                  ClickNode(NodeOf(lFavorites.FavoritesTree, "My Sales Reports"))
+                  CommunicationFactory.RZX2.NodeManipulation(0, New RZX2.RZX2_IPAR_NODE_PROPERTIESTable From {New RZX2.RZX2_IPAR_NODE_PROPERTIES With {.MODE = "D", .ROLE = "SAP_BW__FAVORITES_DEVELOPER", .NODE = "0000000002"}}, Nothing, Nothing)
+                  ClickTool(lFavorites.TBB_DELETE_FOLDER)
+                  Return True
+              End Function,
+              Function() Answer("Yes"),
+              Function() MessageText() = "Delete Folder not successful (8)" AndAlso Answer("OK"),
+              Function()
+                  Assert.Equal({"Favorites", "My Sales Reports"}, Texts(lFavorites.FavoritesTree))
+                  lFavorites.cmdCancel.PerformClick()
+                  Return Cancel()
+              End Function)
+    End Sub
+
+    <Fact>
     Public Sub O10_AnObjectIsAddedToARole()
         Drive(AddressOf mDialog.Run,
               Function() AddFromHistory("role"),

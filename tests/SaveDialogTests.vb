@@ -131,6 +131,11 @@ Public Class SaveDialogTests
         Assert.True(mDialog.SavedObject.Overwritten)
     End Sub
 
+    ''' <summary>Another session removes a folder of the favorites on the server.</summary>
+    Private Sub RemoveOnServer(ByVal iNode As String)
+        CommunicationFactory.RZX2.NodeManipulation(0, New RZX2.RZX2_IPAR_NODE_PROPERTIESTable From {New RZX2.RZX2_IPAR_NODE_PROPERTIES With {.MODE = "D", .ROLE = cFavorites, .NODE = iNode}}, Nothing, Nothing)
+    End Sub
+
     <Fact>
     Public Sub S3_ANewNameIsSavedAndAServerErrorKeepsTheDialogOpen()
         mDialog.CheckObject = True
@@ -170,6 +175,57 @@ Public Class SaveDialogTests
         Dim lNodes As RZX2.RSZW_TREENODESTable = Nothing
         CommunicationFactory.RZX2.OpenObjectsGet(0, Nothing, lNodes, Nothing, Nothing, New RZX2.RSZW_IPAR_OOBJGETTable From {New RZX2.RSZW_IPAR_OOBJGET With {.OBJVIEW = "02", .OBJTYPE = "QU"}})
         Assert.Contains(lNodes, Function(n) n.OBJTEXT = "Budget" And n.NODEID = mDialog.SavedObject.TreeID)
+    End Sub
+
+    <Fact>
+    Public Sub S4_ClosingTheNameDialogCreatesNoFolderAndEnterConfirmsTheName()
+        Drive(AddressOf mDialog.Run,
+              Function()
+                  If Not Pick("My Sales Reports") Then Return False
+                  ClickTool(Form.TBB_CREATE_FOLDER)
+                  Return True
+              End Function,
+              Function()
+                  Dim lName = Shown(Of FolderNameForm)()
+                  If lName Is Nothing Then Return False
+                  lName.Close()
+                  Return True
+              End Function,
+              Function()
+                  Assert.Equal({"My Regional Sales"}, NodeOf(Tree(3), "My Sales Reports").Children.Select(Function(n) n.Text))
+                  ClickTool(Form.TBB_CREATE_FOLDER)
+                  Return True
+              End Function,
+              Function()
+                  Dim lName = Shown(Of FolderNameForm)()
+                  If lName Is Nothing Then Return False
+                  lName.ctlFolderName.Text = "Budget"
+                  Invoke(lName.ctlFolderName, "ProcessDialogKey", Keys.Enter)
+                  Return True
+              End Function,
+              Function()
+                  Assert.Equal("Budget", Tree(3).SelectedNode.Text)
+                  Form.cmdCancel.PerformClick()
+                  Return True
+              End Function)
+    End Sub
+
+    <Fact>
+    Public Sub S4_AFolderTheServerCannotDeleteStaysInTheTree()
+        Drive(AddressOf mDialog.Run,
+              Function()
+                  If Not Pick("My Sales Reports") Then Return False
+                  RemoveOnServer("0000000002")
+                  ClickTool(Form.TBB_DELETE_FOLDER)
+                  Return True
+              End Function,
+              Function() Answer("Yes"),
+              Function() MessageText() = "Delete Folder not successful (8)" AndAlso Answer("OK"),
+              Function()
+                  Assert.NotNull(NodeOf(Tree(3), "My Sales Reports"))
+                  Form.cmdCancel.PerformClick()
+                  Return True
+              End Function)
     End Sub
 
     <Fact>
