@@ -51,9 +51,9 @@ Friend Class RolesTreeForm
     End Property
 
     ''' <summary>
-    ''' Set to 0 by OK and 1 by Cancel.
+    ''' Set to 0 by OK and 1 by Cancel. It starts at 1, so closing the window counts as Cancel.
     ''' </summary>
-    Private pOKCode As Short
+    Private pOKCode As Short = 1
     Public ReadOnly Property OKCode() As Short
         Get
             Return pOKCode
@@ -319,10 +319,14 @@ Friend Class RolesTreeForm
         Next
 
         ' Selects the first node and calls SelChange directly. This way SelectedNodeUID is valid
-        ' even if the user presses OK without clicking.
-        RolesTree.NodesI(1).Selected = True
-        RolesTree.NodesI(1).EnsureVisible()
-        RolesTree_SelChange(RolesTree.NodesI(1), 0)
+        ' even if the user presses OK without clicking. With no folder there is nothing to pick,
+        ' so OK stays off.
+        cmdOK.Enabled = RolesTree.Nodes.Count > 0
+        If cmdOK.Enabled Then
+            RolesTree.NodesI(1).Selected = True
+            RolesTree.NodesI(1).EnsureVisible()
+            RolesTree_SelChange(RolesTree.NodesI(1), 0)
+        End If
         RolesTree.ScreenUpdate = True
     End Sub
 

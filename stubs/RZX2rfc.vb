@@ -129,6 +129,7 @@ Namespace com.sap.bi.et.Communication
                 RemoveNode(lChild)
             Next
             mNodes.Remove(iNode)
+            If iNode.Number = 1 Then mRoles.Remove(iNode.Role)
         End Sub
 #End Region
 

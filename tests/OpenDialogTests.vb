@@ -508,6 +508,28 @@ Public Class OpenDialogTests
               End Function)
     End Sub
 
+    <Fact>
+    Public Sub O10_ThePickerAddsNothingWhenClosedOrWithoutRoles()
+        For Each lRoles As Boolean In {True, False}
+            If Not lRoles Then
+                For Each lRole As String In {"ZSALES_CONTROLLING", "ZFINANCE_REPORTING"}
+                    CommunicationFactory.RZX2.NodeManipulation(0, New RZX2.RZX2_IPAR_NODE_PROPERTIESTable From {New RZX2.RZX2_IPAR_NODE_PROPERTIES With {.MODE = "D", .ROLE = lRole, .NODE = "0000000001"}}, Nothing, Nothing)
+                Next
+            End If
+            Drive(AddressOf mDialog.Run,
+                  Function() AddFromHistory("role"),
+                  Function()
+                      Dim lPicker = Shown(Of RolesTreeForm)()
+                      If lPicker Is Nothing Then Return False
+                      Assert.Equal(lRoles, lPicker.cmdOK.Enabled)
+                      lPicker.Close()
+                      Return True
+                  End Function,
+                  AddressOf Cancel)
+            If lRoles Then Assert.DoesNotContain("Balance Sheet", ServerRows("04", "QU", cSalesControlling))
+        Next
+    End Sub
+
     <Theory>
     <InlineData("Sales by Customer", "01")>
     <InlineData("Reports", "03")>
