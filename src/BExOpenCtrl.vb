@@ -1160,11 +1160,12 @@ Friend Class BExOpenCtrl
 
                 Else
                     ' Without object selection, the click is redirected to the parent folder
-                    ' in the tree.
+                    ' in the tree, which becomes the selected node and the clicked item.
                     iNode.Selected = False 'not possible to select object node
                     If Not iNode.Parent Is Nothing Then
 
                         iNode.Parent.Selected = True
+                        iNode = iNode.Parent
                         pSelectedNode = iNode
                     End If
                 End If
@@ -2049,7 +2050,7 @@ Friend Class BExOpenCtrl
         Select Case pObjectType
             Case "CR"
                 lRSZW_IPAR_OBJ_DELETE.CRYSTAL_REPORT = "X"
-            Case "IT"
+            Case "HT"
                 lRSZW_IPAR_OBJ_DELETE.TEMPLATE = "X"
             Case "IL"
                 lRSZW_IPAR_OBJ_DELETE.ITEM_LIBRARY = "X"
@@ -2065,6 +2066,12 @@ Friend Class BExOpenCtrl
 
 
         CommunicationFactory.RZX2.TreeDeleteRFC(eNumber, itObjDelete)
+        If eNumber <> 0 Then
+            CommunicationFactory.HandleSubRc(eNumber, BExTextPool.R3Text("ID_OS30_ERR_DELETE", "Object Delete not successful"), True)
+            interruptedByServer = False
+            RaiseEvent Wait(False)
+            Exit Sub
+        End If
 
         'If deleted, delete the node from tree
         parent = l_selNode.Parent

@@ -397,6 +397,28 @@ Public Class OpenDialogTests
         Assert.Contains("Sales Workbook", ServerRows("03", "WB"))
     End Sub
 
+    <Fact>
+    Public Sub O8_ALinkTheServerCannotRemoveShowsAnError()
+        mDialog.ObjectType = "WB"
+        Drive(AddressOf mDialog.Run,
+              Function()
+                  If Form() Is Nothing Then Return False
+                  ViewButton("R").PerformClick()
+                  Expand(Tree(2), "Sales Controlling")
+                  ' Another session removes the link first.
+                  CommunicationFactory.RZX2.TreeDeleteRFC(0, New RZX2.RSZW_IPAR_OBJ_DELETETable From {New RZX2.RSZW_IPAR_OBJ_DELETE With {.ROLE = "ZSALES_CONTROLLING", .NODE = "0000000009"}})
+                  ClickNode(NodeOf(Tree(2), "Sales Workbook"))
+                  ClickTool(Form.TBB_DELETE)
+                  Return True
+              End Function,
+              Function() Answer("Yes"),
+              Function() MessageText() = "Object Delete not successful (4)" AndAlso Answer("OK"),
+              Function()
+                  Assert.Equal("Sales Workbook", Form.ctlSearchTxt.Text)
+                  Return Cancel()
+              End Function)
+    End Sub
+
     ''' <summary>Clicks Balance Sheet in History, then Add to Favorites or Add to Role.</summary>
     Private Function AddFromHistory(ByVal iTo As String) As Boolean
         If Form() Is Nothing Then Return False

@@ -140,11 +140,26 @@ Public Class SaveDialogTests
     Public Sub S3_ANewNameIsSavedAndAServerErrorKeepsTheDialogOpen()
         mDialog.CheckObject = True
         Drive(AddressOf mDialog.Run,
-              Function() Pick("Sales by Customer") AndAlso Save(),
+              Function()
+                  If Not Pick("My Sales Reports") Then Return False
+                  RemoveOnServer("0000000002")
+                  Return Save()
+              End Function,
               Function() MessageText() = "Object Check not successful (8)" AndAlso Answer("OK"),
-              Function() Pick("My Sales Reports") AndAlso Save())
+              Function() Pick("Favorites") AndAlso Save())
         Assert.Equal(0, mDialog.OKCode)
         Assert.False(mDialog.SavedObject.Overwritten)
+    End Sub
+
+    <Fact>
+    Public Sub S2_AnObjectPickedWithoutObjectSelectionSavesInItsFolder()
+        Drive(AddressOf mDialog.Run,
+              Function() Pick("My Regional Sales"),
+              Function()
+                  Assert.Equal("My Sales Reports", Tree(3).SelectedNode.Text)
+                  Return Save()
+              End Function)
+        Assert.Equal({cFavorites & "0000000002", "0000000002"}, {mDialog.SavedObject.TreeID, mDialog.SavedObject.Node})
     End Sub
 
     Private Function FolderName(ByVal iName As String) As Boolean
