@@ -610,7 +610,7 @@ Friend Class BExOpenCtrl
                 Application.DoEvents()
                 DisplayFolders()
                 'fire button clicked event
-                RaiseEvent ButtonClicked(CStr(4), BExTextPool.R3Text("ID_OS30_BUTTON_FOLDERS", "Folders"))
+                RaiseEvent ButtonClicked("B", BExTextPool.R3Text("ID_OS30_BUTTON_FOLDERS", "Folders"))
             Else
                 ocxButtonBar.ColorButton("R")
                 Application.DoEvents()
@@ -1457,6 +1457,7 @@ Friend Class BExOpenCtrl
         lRSZW_IPAR_OOBJGET.OBJID = lNode.Items("UID").Text
 
         CommunicationFactory.RZX2.OpenObjectsGet(eSuccessful, etProperties, etNodes, etEparObj, iFilter, itObject)
+        If eSuccessful <> 0 Then CommunicationFactory.HandleSubRc(eSuccessful, BExTextPool.R3Text("ID_OS30_ERR_INT", "OpenObjectsGet (Expand) not successful"), True)
 
         If etNodes.Count > 0 Then
             ' The first returned row is always dropped. The next row is dropped as well, but
@@ -1520,6 +1521,7 @@ Friend Class BExOpenCtrl
         CommunicationFactory.RZX2.OpenObjectsGet(eSuccessful, etProperties, etNodes, etEparObj, iFilter, itObject)
         ' A failed load leaves pInfoAreasLoaded False, so the next visit retries.
         If eSuccessful <> 0 Then
+            CommunicationFactory.HandleSubRc(eSuccessful, BExTextPool.R3Text("ID_OS30_ERR_INT", "OpenObjectsGet (Display InfoAreas) not successful"), True)
             RaiseEvent Wait(False)
             interruptedByServer = False
             Exit Sub
@@ -1779,6 +1781,7 @@ Friend Class BExOpenCtrl
         ' Read data
         '----------
         CommunicationFactory.RZX2.OpenObjectsGet(eSuccessful, eObject, eNodes, eEparObj, iFilter, eIPARObject)
+        If eSuccessful <> 0 Then CommunicationFactory.HandleSubRc(eSuccessful, BExTextPool.R3Text("ID_OS30_ERR_INT", "OpenObjectsGet (Search) not successful"), True)
         ' Search results always go to tree 1 and replace whatever it held before.
         ShowFoundNodes(eNodes, 1)
         interruptedByServer = False
@@ -2330,7 +2333,7 @@ Friend Class BExOpenCtrl
         lRSZW_IPAR_OOBJGET = New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
         lRSZW_IPAR_OOBJGET.OBJVIEW = IIf(iRoleItem, "04", "02")
         lRSZW_IPAR_OOBJGET.OBJTYPE = pObjectType
-        lRSZW_IPAR_OOBJGET.OPEN_MODE = """"
+        lRSZW_IPAR_OOBJGET.OPEN_MODE = ""
         itObject.Add(lRSZW_IPAR_OOBJGET)
 
         Dim [property] As com.sap.bi.et.Communication.RZX2.RSZW_PROPERTIESTable

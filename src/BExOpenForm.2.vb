@@ -207,6 +207,8 @@ Partial Friend Class BExOpenForm
             ' Clears the wait cursor that DoSearch turned on.
             ocxOpenCtrl_Wait(False)
         End If
+        ' A click that ends nothing leaves no Change or Display code for a later Open.
+        If pOKCode <> 0 Then pClickedButton = "00"
     End Sub
 
 
@@ -276,8 +278,8 @@ Partial Friend Class BExOpenForm
 
 
     Private Sub BExOpenForm_Paint(ByVal iEventSender As Object, ByVal iEventArgs As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
-        ' Each paint shows the toolbar again.
-        ocxToolbar.Visible = True
+        ' Each paint shows the toolbar again, except for AL, whose init hides it.
+        If pObjectType <> "AL" Then ocxToolbar.Visible = True
     End Sub
 
 
@@ -382,7 +384,7 @@ Partial Friend Class BExOpenForm
 
 
     Private Sub picHeader_Resize(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles picHeader.Resize
-        ocxToolbar.SetBounds(picHeader.Width - Me.Width - 200, 0, 0, 0, BoundsSpecified.X)
+        ocxToolbar.SetBounds(picHeader.Width - Me.Width, 0, 0, 0, BoundsSpecified.X)
     End Sub
 
 

@@ -42,9 +42,10 @@ Public Class xBExTableTree
         xNSelectedImgNr = SAPImageListIndex(iSelectedImgNr, -1)
 
         newNode = NodesAddEx(iRoot, iAddType, iItemOpenKey, iObj, xImageNr, xNSelectedImgNr, iNodeType)
-        ' The plain text is kept in the "Text" item so SwitchTechName can rebuild the label
-        ' later.
+        ' The plain text and the technical name are kept in the "Text" and "Techname" items so
+        ' SwitchTechName can rebuild the label later.
         newNode.Items("Text").Text = iObj.ToString
+        newNode.Items("Techname").Text = iTechname
         If mTechMode = True Then
             ' Same format as SwitchTechName: technical name "Q1" and text "Sales" give "Q1
             ' (Sales)".
