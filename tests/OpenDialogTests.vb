@@ -497,7 +497,7 @@ Public Class OpenDialogTests
                   lFavorites = Shown(Of FavoritesTreeForm)()
                   If lFavorites Is Nothing Then Return False
                   ClickNode(NodeOf(lFavorites.FavoritesTree, "My Sales Reports"))
-                  CommunicationFactory.RZX2.NodeManipulation(0, New RZX2.RZX2_IPAR_NODE_PROPERTIESTable From {New RZX2.RZX2_IPAR_NODE_PROPERTIES With {.MODE = "D", .ROLE = "SAP_BW__FAVORITES_DEVELOPER", .NODE = "0000000002"}}, Nothing, Nothing)
+                  RemoveOnServer("SAP_BW__FAVORITES_DEVELOPER", "0000000002")
                   ClickTool(lFavorites.TBB_DELETE_FOLDER)
                   Return True
               End Function,
@@ -535,7 +535,7 @@ Public Class OpenDialogTests
         For Each lRoles As Boolean In {True, False}
             If Not lRoles Then
                 For Each lRole As String In {"ZSALES_CONTROLLING", "ZFINANCE_REPORTING"}
-                    CommunicationFactory.RZX2.NodeManipulation(0, New RZX2.RZX2_IPAR_NODE_PROPERTIESTable From {New RZX2.RZX2_IPAR_NODE_PROPERTIES With {.MODE = "D", .ROLE = lRole, .NODE = "0000000001"}}, Nothing, Nothing)
+                    RemoveOnServer(lRole, "0000000001")
                 Next
             End If
             Drive(AddressOf mDialog.Run,

@@ -131,18 +131,13 @@ Public Class SaveDialogTests
         Assert.True(mDialog.SavedObject.Overwritten)
     End Sub
 
-    ''' <summary>Another session removes a folder of the favorites on the server.</summary>
-    Private Sub RemoveOnServer(ByVal iNode As String)
-        CommunicationFactory.RZX2.NodeManipulation(0, New RZX2.RZX2_IPAR_NODE_PROPERTIESTable From {New RZX2.RZX2_IPAR_NODE_PROPERTIES With {.MODE = "D", .ROLE = cFavorites, .NODE = iNode}}, Nothing, Nothing)
-    End Sub
-
     <Fact>
     Public Sub S3_ANewNameIsSavedAndAServerErrorKeepsTheDialogOpen()
         mDialog.CheckObject = True
         Drive(AddressOf mDialog.Run,
               Function()
                   If Not Pick("My Sales Reports") Then Return False
-                  RemoveOnServer("0000000002")
+                  RemoveOnServer(cFavorites, "0000000002")
                   Return Save()
               End Function,
               Function() MessageText() = "Object Check not successful (8)" AndAlso Answer("OK"),
@@ -170,14 +165,16 @@ Public Class SaveDialogTests
         Return True
     End Function
 
+    Private Function CreateFolderIn(ByVal iFolder As String) As Boolean
+        If Not Pick(iFolder) Then Return False
+        ClickTool(Form.TBB_CREATE_FOLDER)
+        Return True
+    End Function
+
     <Fact>
     Public Sub S4_AFolderIsCreatedOnTheServerAndSelected()
         Drive(AddressOf mDialog.Run,
-              Function()
-                  If Not Pick("My Sales Reports") Then Return False
-                  ClickTool(Form.TBB_CREATE_FOLDER)
-                  Return True
-              End Function,
+              Function() CreateFolderIn("My Sales Reports"),
               Function() FolderName(" "),
               Function() MessageText() = "Enter a folder name" AndAlso Answer("OK"),
               Function() FolderName("Budget"),
@@ -195,11 +192,7 @@ Public Class SaveDialogTests
     <Fact>
     Public Sub S4_ClosingTheNameDialogCreatesNoFolderAndEnterConfirmsTheName()
         Drive(AddressOf mDialog.Run,
-              Function()
-                  If Not Pick("My Sales Reports") Then Return False
-                  ClickTool(Form.TBB_CREATE_FOLDER)
-                  Return True
-              End Function,
+              Function() CreateFolderIn("My Sales Reports"),
               Function()
                   Dim lName = Shown(Of FolderNameForm)()
                   If lName Is Nothing Then Return False
@@ -230,7 +223,7 @@ Public Class SaveDialogTests
         Drive(AddressOf mDialog.Run,
               Function()
                   If Not Pick("My Sales Reports") Then Return False
-                  RemoveOnServer("0000000002")
+                  RemoveOnServer(cFavorites, "0000000002")
                   ClickTool(Form.TBB_DELETE_FOLDER)
                   Return True
               End Function,

@@ -73,6 +73,11 @@ Friend Module UI
         Return lNodes.ConvertAll(Function(n) n.OBJTEXT).ToArray()
     End Function
 
+    ''' <summary>Another session deletes a folder (node 1: the whole role) on the server.</summary>
+    Sub RemoveOnServer(ByVal iRole As String, ByVal iNode As String)
+        CommunicationFactory.RZX2.NodeManipulation(0, New RZX2.RZX2_IPAR_NODE_PROPERTIESTable From {New RZX2.RZX2_IPAR_NODE_PROPERTIES With {.MODE = "D", .ROLE = iRole, .NODE = iNode}}, Nothing, Nothing)
+    End Sub
+
     Function Shown(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T).LastOrDefault(Function(f) f.Visible)
     End Function
