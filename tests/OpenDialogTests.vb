@@ -26,6 +26,8 @@ Public Class OpenDialogTests
     End Function
 
     Private Function Cancel() As Boolean
+        ' Cancel is ignored while a server call runs (a closed child dialog may not have returned yet).
+        If Form.ocxOpenCtrl.interruptedByServer Then Return False
         Form.cmdCancel.PerformClick()
         Return True
     End Function
