@@ -361,7 +361,7 @@ Public Class OpenDialogTests
               Function() DeleteFromTree("R", "Sales by Region", "Sales Controlling", "Reports", "Regional Reports"),
               Function() Choose(True),
               Function()
-                  Dim lUseList = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text.StartsWith("Where-Used List: ZSD_C03_Q001"))
+                  Dim lUseList = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.Text.StartsWith("Where-Used List: ZSD_C03_Q001"))
                   If lUseList Is Nothing Then Return False
                   Assert.Equal("WB  ZWB_SALES  Sales Workbook", lUseList.Controls.OfType(Of ListBox).Single().Items(0))
                   lUseList.Close()

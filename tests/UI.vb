@@ -20,7 +20,9 @@ Friend Module UI
         Dim lStart As Action = Nothing
         ' Each tick starts the next timer before its step, so while a step waits on a modal
         ' dialog or message box that it opened, the next steps can answer it; otherwise a step
-        ' waits for the one before it to finish.
+        ' waits for the one before it to finish. Under Mono, ticks also run while a dialog's window
+        ' is being shown (inside its Visible setter, before its message loop), where closing it
+        ' is lost; such a tick does no step.
         lStart = Sub()
                      Dim lTimer As New Timer With {.Interval = 50}
                      AddHandler lTimer.Tick,
@@ -36,6 +38,9 @@ Friend Module UI
                                  Next
                                  Return
                              End If
+                             Dim lCalls As List(Of String) = New StackTrace().GetFrames().Select(Function(f) f.GetMethod.Name).ToList()
+                             Dim lShowing As Integer = lCalls.IndexOf("SetVisibleCore")
+                             If lShowing >= 0 AndAlso (lCalls.IndexOf("RunLoop") < 0 OrElse lShowing < lCalls.IndexOf("RunLoop")) Then Return
                              If lIndex >= iSteps.Length OrElse (lActive.Count > 0 AndAlso lActive.Peek() >= ModalCount() AndAlso Not mInMenu) Then Return
                              Dim lStep As Integer = lIndex
                              lActive.Push(ModalCount())
