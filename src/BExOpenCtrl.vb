@@ -85,7 +85,7 @@ Friend Class BExOpenCtrl
 
         InitializeComponent()
 
-        Dim lInt17 As Integer
+        Dim lColumn As Integer
         ' Built only after InitializeComponent, because the _ocxTree fields are Nothing before
         ' it. InitTree, ClearTree, TreeView and every handler index this array, so the element
         ' order has to match the tree indices.
@@ -102,8 +102,8 @@ Friend Class BExOpenCtrl
         _ocxTree0.HierarchyColumnIndex = 2
         _ocxTree0.Structures("Level").Hidden = True
 
-        For lInt17 = 0 To _ocxTree0.Columns.Count - 1
-            _ocxTree0.Columns(lInt17).Hidden = True
+        For lColumn = 0 To _ocxTree0.Columns.Count - 1
+            _ocxTree0.Columns(lColumn).Hidden = True
         Next
         _ocxTree0.Columns("Text").Hidden = False
         _ocxTree0.Columns("Techname").Hidden = False
@@ -117,8 +117,8 @@ Friend Class BExOpenCtrl
         _ocxTree1.HierarchyColumnIndex = 2
         _ocxTree1.Structures("Level").Hidden = True
 
-        For lInt17 = 0 To _ocxTree1.Columns.Count - 1
-            _ocxTree1.Columns(lInt17).Hidden = True
+        For lColumn = 0 To _ocxTree1.Columns.Count - 1
+            _ocxTree1.Columns(lColumn).Hidden = True
         Next
         _ocxTree1.Columns("Text").Hidden = False
         _ocxTree1.Columns("Techname").Hidden = False
@@ -132,8 +132,8 @@ Friend Class BExOpenCtrl
         _ocxTree2.HierarchyColumnIndex = 2
         _ocxTree2.Structures("Level").Hidden = True
 
-        For lInt17 = 0 To _ocxTree2.Columns.Count - 1
-            _ocxTree2.Columns(lInt17).Hidden = True
+        For lColumn = 0 To _ocxTree2.Columns.Count - 1
+            _ocxTree2.Columns(lColumn).Hidden = True
         Next
         _ocxTree2.Columns("Text").Hidden = False
         _ocxTree2.Columns("Techname").Hidden = False
@@ -145,8 +145,8 @@ Friend Class BExOpenCtrl
             .AddColumns((New String() {"Level", "Image", "Text", "UID", "ObjType", "Techname", "IsFolder", "Auth", "QueryRoleId", "AttribKey", "AttribText"}))
         End With
         _ocxTree3.HierarchyColumnIndex = 2
-        For lInt17 = 0 To _ocxTree3.Columns.Count - 1
-            _ocxTree3.Columns(lInt17).Hidden = True
+        For lColumn = 0 To _ocxTree3.Columns.Count - 1
+            _ocxTree3.Columns(lColumn).Hidden = True
         Next
         _ocxTree3.Columns("Text").Hidden = False
         _ocxTree3.Columns("Techname").Hidden = False
@@ -160,8 +160,8 @@ Friend Class BExOpenCtrl
         _ocxTree4.HierarchyColumnIndex = 2
         _ocxTree4.Structures("Level").Hidden = True
 
-        For lInt17 = 0 To _ocxTree4.Columns.Count - 1
-            _ocxTree4.Columns(lInt17).Hidden = True
+        For lColumn = 0 To _ocxTree4.Columns.Count - 1
+            _ocxTree4.Columns(lColumn).Hidden = True
         Next
         _ocxTree4.Columns("Text").Hidden = False
         _ocxTree4.Columns("Techname").Hidden = False
@@ -794,10 +794,10 @@ Friend Class BExOpenCtrl
         '*************************************************************************************************************
         ' Wrapper function which switches the flag defining technical names come visible or not
         '*************************************************************************************************************
-        Dim lConst As Short
-        For lConst = 0 To 4
-            ocxTreeAr(lConst).SwitchTechName(iFlag)
-        Next lConst
+        Dim lIndex As Short
+        For lIndex = 0 To 4
+            ocxTreeAr(lIndex).SwitchTechName(iFlag)
+        Next lIndex
     End Sub
 
     Private Sub ocxTree_0_ContextMenuNode(ByVal iSender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree0.ContextMenuNode
@@ -1381,14 +1381,14 @@ Friend Class BExOpenCtrl
 
     End Sub
 
-    Private Sub ocxTree_3_ExpandNoChildren(ByVal iSsender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree3.ExpandNoChildren
+    Private Sub ocxTree_3_ExpandNoChildren(ByVal iSender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree3.ExpandNoChildren
         '****************************************************************************************************
         ' Read all children of a node.
         '****************************************************************************************************
         ocxTree_ExpandNoChildren(3, iArgs.Node.Key)
     End Sub
 
-    Private Sub ocxTree_4_ExpandNoChildren(ByVal iSsender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree4.ExpandNoChildren
+    Private Sub ocxTree_4_ExpandNoChildren(ByVal iSender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree4.ExpandNoChildren
         '****************************************************************************************************
         ' Read all children of a node.
         '****************************************************************************************************
@@ -1796,7 +1796,7 @@ Friend Class BExOpenCtrl
         Dim lNode As IBExTreeNode, lParentNode As IBExTreeNode
         Dim lFolder As Boolean
         Dim lExpander As Boolean, lExpanded As Boolean
-        Dim lFolderNumber As Integer
+        Dim lIconNumber As Integer
         Dim lRSZW_TREENODES As com.sap.bi.et.Communication.RZX2.RSZW_TREENODES
 
         ' ShowFoundNodes switches the visible tree itself, so callers need not call TreeView
@@ -1834,15 +1834,15 @@ Friend Class BExOpenCtrl
             ' Integer.Parse throw, because this loop has no fallback like the one in FillTree.
             If lRSZW_TREENODES.ICONID = "" Then lRSZW_TREENODES.ICONID = "664"
 
-            lFolderNumber = Integer.Parse(lRSZW_TREENODES.ICONID)
+            lIconNumber = Integer.Parse(lRSZW_TREENODES.ICONID)
 
             ' Both an empty PARENTID and the ten-zero key mark a top-level row here. FillTree
             ' treats only the empty one that way.
             If lParentKey = "" Or lParentKey = "0000000000" Then
                 'add node with level 1
-                lNode = ocxTreeAr(iView).AddEx(Nothing, BExTree.BExTreeConst.TreeAddType.TreeLast, lNodeKey, lText, lFolderNumber, lFolderNumber, If(lFolder, BExTree.BExTreeConst.TreeNodeType.NodeExpanded, BExTree.BExTreeConst.TreeNodeType.NodeBase), lRSZW_TREENODES.OBJTECHNAME)
+                lNode = ocxTreeAr(iView).AddEx(Nothing, BExTree.BExTreeConst.TreeAddType.TreeLast, lNodeKey, lText, lIconNumber, lIconNumber, If(lFolder, BExTree.BExTreeConst.TreeNodeType.NodeExpanded, BExTree.BExTreeConst.TreeNodeType.NodeBase), lRSZW_TREENODES.OBJTECHNAME)
                 lNode.Items("UID").Text = lRSZW_TREENODES.OBJUID
-                lNode.Items("Image").Text = (lFolderNumber).ToString
+                lNode.Items("Image").Text = lIconNumber.ToString
                 lNode.Items("ObjType").Text = lRSZW_TREENODES.OBJTYPE
                 lNode.Items("Techname").Text = lRSZW_TREENODES.OBJTECHNAME
                 lNode.IsFolder = lFolder
@@ -1854,9 +1854,9 @@ Friend Class BExOpenCtrl
 
                 If Not lParentNode Is Nothing Then
 
-                    lNode = ocxTreeAr(iView).AddEx(lParentNode, BExTree.BExTreeConst.TreeAddType.TreeAfter, lNodeKey, lText, lFolderNumber, lFolderNumber, IIf(lFolder = True, BExTree.BExTreeConst.TreeNodeType.NodeExpanded, BExTree.BExTreeConst.TreeNodeType.NodeBase), lRSZW_TREENODES.OBJTECHNAME)
+                    lNode = ocxTreeAr(iView).AddEx(lParentNode, BExTree.BExTreeConst.TreeAddType.TreeAfter, lNodeKey, lText, lIconNumber, lIconNumber, IIf(lFolder = True, BExTree.BExTreeConst.TreeNodeType.NodeExpanded, BExTree.BExTreeConst.TreeNodeType.NodeBase), lRSZW_TREENODES.OBJTECHNAME)
                     lNode.EnsureVisible()
-                    lNode.Items("Image").Text = (lFolderNumber).ToString
+                    lNode.Items("Image").Text = lIconNumber.ToString
                     lNode.Items("UID").Text = lRSZW_TREENODES.OBJUID
                     lNode.Items("ObjType").Text = lRSZW_TREENODES.OBJTYPE
                     lNode.Items("Techname").Text = lRSZW_TREENODES.OBJTECHNAME
@@ -2252,7 +2252,7 @@ Friend Class BExOpenCtrl
         Dim lNode As IBExTreeNode, lParentNode As IBExTreeNode
         Dim lFolder As Boolean
         Dim lExpander As Boolean, lExpanded As Boolean
-        Dim lFolderNumber As Integer
+        Dim lIconNumber As Integer
 
         lNodeKey = iNewFolder.NODEID
         lText = iNewFolder.OBJTEXT
@@ -2261,23 +2261,23 @@ Friend Class BExOpenCtrl
         lExpanded = False
 
         ' An empty ICONID gives image 665, and a non-numeric one makes Integer.Parse throw.
-        If iNewFolder.ICONID = "" Then lFolderNumber = 665 Else lFolderNumber = Integer.Parse(iNewFolder.ICONID)
+        If iNewFolder.ICONID = "" Then lIconNumber = 665 Else lIconNumber = Integer.Parse(iNewFolder.ICONID)
 
         lFolder = iNewFolder.ISFOLDER = "X" Or iNewFolder.ISFOLDER = "1"
         lExpander = iNewFolder.EXPANDER = "X" Or iNewFolder.EXPANDER = "1"
         lExpanded = iNewFolder.EXPANDED = "X" Or iNewFolder.EXPANDED = "1"
 
-        lFolderNumber = lFolderNumber
+        lIconNumber = lIconNumber
 
         ' pSelectedNode must be set. An empty key adds the folder at top level; otherwise the
         ' folder is inserted relative to the selected node. The new folder is then selected,
         ' which in save mode makes it pSelectedNode.
         If pSelectedNode.Key = "" Then
             'add node with level 1
-            lNode = ocxTreeAr(pTreeView).AddEx(Nothing, BExTree.BExTreeConst.TreeAddType.TreeLast, lNodeKey, lText, lFolderNumber, lFolderNumber, BExTree.BExTreeConst.TreeNodeType.NodeExpanded, iNewFolder.OBJTECHNAME)
+            lNode = ocxTreeAr(pTreeView).AddEx(Nothing, BExTree.BExTreeConst.TreeAddType.TreeLast, lNodeKey, lText, lIconNumber, lIconNumber, BExTree.BExTreeConst.TreeNodeType.NodeExpanded, iNewFolder.OBJTECHNAME)
             lNode.Items("UID").Text = iNewFolder.OBJUID
             lNode.Items("Techname").Text = iNewFolder.OBJTECHNAME
-            lNode.Items("Image").Text = (lFolderNumber).ToString
+            lNode.Items("Image").Text = lIconNumber.ToString
             lNode.IsFolder = True
             lNode.Selected = True
             ocxTree_SelChange(pTreeView, lNode, 0)
@@ -2285,9 +2285,9 @@ Friend Class BExOpenCtrl
             lParentNode = ocxTreeAr(pTreeView).NodesK(pSelectedNode.Key)
 
             If Not lParentNode Is Nothing Then
-                lNode = ocxTreeAr(pTreeView).AddEx(lParentNode, BExTree.BExTreeConst.TreeAddType.TreeAfter, lNodeKey, lText, lFolderNumber, lFolderNumber, BExTree.BExTreeConst.TreeNodeType.NodeExpanded, iNewFolder.OBJTECHNAME)
+                lNode = ocxTreeAr(pTreeView).AddEx(lParentNode, BExTree.BExTreeConst.TreeAddType.TreeAfter, lNodeKey, lText, lIconNumber, lIconNumber, BExTree.BExTreeConst.TreeNodeType.NodeExpanded, iNewFolder.OBJTECHNAME)
                 lNode.EnsureVisible()
-                lNode.Items("Image").Text = (lFolderNumber).ToString
+                lNode.Items("Image").Text = lIconNumber.ToString
                 lNode.Items("Techname").Text = iNewFolder.OBJTECHNAME
                 lNode.Items("UID").Text = iNewFolder.OBJUID
                 lNode.IsFolder = True
@@ -2309,8 +2309,8 @@ Friend Class BExOpenCtrl
         Dim etEparProp As com.sap.bi.et.Communication.RZX2.RZX2_EPAR_NODE_PROPERTIESTable
         Dim itIparProp As com.sap.bi.et.Communication.RZX2.RZX2_IPAR_NODE_PROPERTIESTable
         Dim etFavoriteNodes As com.sap.bi.et.Communication.RZX2.RSZW_TREENODESTable
-        Dim eLRSZW_EPAR_NODE_PROPERTIES As com.sap.bi.et.Communication.RZX2.RZX2_EPAR_NODE_PROPERTIES
-        Dim eLRZX2_IPAR_NODE_PROPERTIES As com.sap.bi.et.Communication.RZX2.RZX2_IPAR_NODE_PROPERTIES
+        Dim lRZX2_EPAR_NODE_PROPERTIES As com.sap.bi.et.Communication.RZX2.RZX2_EPAR_NODE_PROPERTIES
+        Dim lRZX2_IPAR_NODE_PROPERTIES As com.sap.bi.et.Communication.RZX2.RZX2_IPAR_NODE_PROPERTIES
         Dim lRSZW_IPAR_OOBJGET As com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
         Dim itObjects As com.sap.bi.et.Communication.RZX2.RSZW_TREENODESTable
         Dim lSAP_GUID As String
@@ -2394,10 +2394,10 @@ Friend Class BExOpenCtrl
         ElseIf pObjectType = "IL" Or pObjectType = "HT" Then
             lSAP_GUID = GetTemplateURL(pSelectedNode.Items("Techname").Text)
         ElseIf pObjectType = "CR" Then
-            eLRZX2_IPAR_NODE_PROPERTIES = New com.sap.bi.et.Communication.RZX2.RZX2_IPAR_NODE_PROPERTIES
-            eLRZX2_IPAR_NODE_PROPERTIES.MODE = "C"
-            eLRZX2_IPAR_NODE_PROPERTIES.SAP_GUID = pSelectedNode.Items("Techname").Text
-            itIparProp.Add(eLRZX2_IPAR_NODE_PROPERTIES)
+            lRZX2_IPAR_NODE_PROPERTIES = New com.sap.bi.et.Communication.RZX2.RZX2_IPAR_NODE_PROPERTIES
+            lRZX2_IPAR_NODE_PROPERTIES.MODE = "C"
+            lRZX2_IPAR_NODE_PROPERTIES.SAP_GUID = pSelectedNode.Items("Techname").Text
+            itIparProp.Add(lRZX2_IPAR_NODE_PROPERTIES)
             CommunicationFactory.RZX2.NodeManipulation(eNumber, itIparProp, etEparProp, itObjects)
             If eNumber <> 0 Then
                 CommunicationFactory.HandleSubRc(eNumber, BExTextPool.R3Text("ID_OS30_ERR_CREATE_FAVO", "Create Favorite not successful"), True)
@@ -2407,9 +2407,9 @@ Friend Class BExOpenCtrl
             End If
 
             ' When several rows come back, the URL of the last one wins.
-            For Each eLRSZW_EPAR_NODE_PROPERTIES In etEparProp
-                lSAP_GUID = eLRSZW_EPAR_NODE_PROPERTIES.URL
-            Next eLRSZW_EPAR_NODE_PROPERTIES
+            For Each lRZX2_EPAR_NODE_PROPERTIES In etEparProp
+                lSAP_GUID = lRZX2_EPAR_NODE_PROPERTIES.URL
+            Next lRZX2_EPAR_NODE_PROPERTIES
 
         End If
 
@@ -2421,23 +2421,23 @@ Friend Class BExOpenCtrl
             Exit Sub
         End If
 
-        eLRZX2_IPAR_NODE_PROPERTIES = New com.sap.bi.et.Communication.RZX2.RZX2_IPAR_NODE_PROPERTIES
-        itIparProp.Add(eLRZX2_IPAR_NODE_PROPERTIES)
-        eLRZX2_IPAR_NODE_PROPERTIES.MODE = "S"
+        lRZX2_IPAR_NODE_PROPERTIES = New com.sap.bi.et.Communication.RZX2.RZX2_IPAR_NODE_PROPERTIES
+        itIparProp.Add(lRZX2_IPAR_NODE_PROPERTIES)
+        lRZX2_IPAR_NODE_PROPERTIES.MODE = "S"
         ' Same split as for deletes: role in the first 30 characters of the favorite node id,
         ' node in the next 10.
-        eLRZX2_IPAR_NODE_PROPERTIES.ROLE = Strings.Left(lFavoriteNodeId, 30)
-        eLRZX2_IPAR_NODE_PROPERTIES.NODE = Mid(lFavoriteNodeId, 31, 10)
-        eLRZX2_IPAR_NODE_PROPERTIES.URL = lSAP_GUID
+        lRZX2_IPAR_NODE_PROPERTIES.ROLE = Strings.Left(lFavoriteNodeId, 30)
+        lRZX2_IPAR_NODE_PROPERTIES.NODE = Mid(lFavoriteNodeId, 31, 10)
+        lRZX2_IPAR_NODE_PROPERTIES.URL = lSAP_GUID
 
         If pObjectType = "QU" Then
-            eLRZX2_IPAR_NODE_PROPERTIES.SAP_GUID = pSelectedNode.Items("UID").Text ' the valid GUID of the QUERY 
+            lRZX2_IPAR_NODE_PROPERTIES.SAP_GUID = pSelectedNode.Items("UID").Text ' the valid GUID of the QUERY 
         Else
-            eLRZX2_IPAR_NODE_PROPERTIES.SAP_GUID = pSelectedNode.Items("Techname").Text
+            lRZX2_IPAR_NODE_PROPERTIES.SAP_GUID = pSelectedNode.Items("Techname").Text
         End If
 
-        eLRZX2_IPAR_NODE_PROPERTIES.TEXT = pSelectedNode.Items("Text").Text
-        eLRZX2_IPAR_NODE_PROPERTIES.OBJTYPE = pSelectedNode.ObjType.ToString()
+        lRZX2_IPAR_NODE_PROPERTIES.TEXT = pSelectedNode.Items("Text").Text
+        lRZX2_IPAR_NODE_PROPERTIES.OBJTYPE = pSelectedNode.ObjType.ToString()
 
         CommunicationFactory.RZX2.NodeManipulation(eNumber, itIparProp, etEparProp, itObjects)
         If eNumber <> 0 Then

@@ -357,7 +357,7 @@ Partial Friend Class BExOpenForm
     ''' Context menu entries go through the toolbar handler, so menu and toolbar behave the
     ''' same.
     ''' </summary>
-    Private Sub ocxOpenCtrl_MenuchangeClicked() Handles ocxOpenCtrl.MenuChangeClicked
+    Private Sub ocxOpenCtrl_MenuChangeClicked() Handles ocxOpenCtrl.MenuChangeClicked
         ocxToolbar_ButtonClick(ocxToolbar, New System.Windows.Forms.ToolBarButtonClickEventArgs(TBB_CHANGE))
     End Sub
 

@@ -528,12 +528,12 @@ Partial Friend Class BExSaveForm
 		' Blocks Cancel and Save while the node is created on the server.
 		Me.ocxOpenCtrl.interruptedByServer = True
 
-		Dim lRSZW_IPAR_NODE_PROPERTIES As New RZX2.RZX2_IPAR_NODE_PROPERTIES
-		lIparNodeProperties.Add(lRSZW_IPAR_NODE_PROPERTIES)
-		lRSZW_IPAR_NODE_PROPERTIES.MODE = "F" 'F=insert node D=delete node
-		lRSZW_IPAR_NODE_PROPERTIES.ROLE = pSavedObject.Role 'name of role(0v2 name)
-		lRSZW_IPAR_NODE_PROPERTIES.NODE = pSavedObject.Node 'node number
-		lRSZW_IPAR_NODE_PROPERTIES.TEXT = lText
+		Dim lRZX2_IPAR_NODE_PROPERTIES As New RZX2.RZX2_IPAR_NODE_PROPERTIES
+		lIparNodeProperties.Add(lRZX2_IPAR_NODE_PROPERTIES)
+		lRZX2_IPAR_NODE_PROPERTIES.MODE = "F" 'F=insert node D=delete node
+		lRZX2_IPAR_NODE_PROPERTIES.ROLE = pSavedObject.Role 'name of role(0v2 name)
+		lRZX2_IPAR_NODE_PROPERTIES.NODE = pSavedObject.Node 'node number
+		lRZX2_IPAR_NODE_PROPERTIES.TEXT = lText
 
 		CommunicationFactory.RZX2.NodeManipulation(lRc, lIparNodeProperties, lEparNodeProperties, lTreeNodes)
 

@@ -227,7 +227,7 @@ Partial Friend Class FavoritesTreeForm
     ''' </summary>
     Public Sub Init(ByRef iNodes As RZX2.RSZW_TREENODESTable)
 
-        Dim NodeProperties As RZX2.RSZW_TREENODES
+        Dim lRSZW_TREENODES As RZX2.RSZW_TREENODES
         Dim lNode As IBExTreeNode
         Dim lParent As IBExTreeNode
         Dim lNodeHasChildren As Boolean
@@ -248,23 +248,23 @@ Partial Friend Class FavoritesTreeForm
         FavoritesTree.Nodes.Clear()
 
 
-        For Each NodeProperties In iNodes
+        For Each lRSZW_TREENODES In iNodes
             ' Only folders are loaded; entries that are not folders never appear in this tree.
-            lIsFolder = (NodeProperties.ISFOLDER = "X") Or (NodeProperties.ISFOLDER = "1")
+            lIsFolder = (lRSZW_TREENODES.ISFOLDER = "X") Or (lRSZW_TREENODES.ISFOLDER = "1")
             If lIsFolder Then
-                lKey = NodeProperties.NODEID
-                lParentKey = NodeProperties.PARENTID
-                lText = NodeProperties.OBJTEXT
-                lNodeHasChildren = (NodeProperties.EXPANDER = "X") Or (NodeProperties.EXPANDER = "1")
-                lExpanded = (NodeProperties.EXPANDED = "X") Or (NodeProperties.EXPANDED = "1")
+                lKey = lRSZW_TREENODES.NODEID
+                lParentKey = lRSZW_TREENODES.PARENTID
+                lText = lRSZW_TREENODES.OBJTEXT
+                lNodeHasChildren = (lRSZW_TREENODES.EXPANDER = "X") Or (lRSZW_TREENODES.EXPANDER = "1")
+                lExpanded = (lRSZW_TREENODES.EXPANDED = "X") Or (lRSZW_TREENODES.EXPANDED = "1")
                 ' Unlike CreateNewFolderFrontend, there is no default icon here, so an empty or
                 ' non-numeric ICONID throws.
-                lIconID = Integer.Parse(NodeProperties.ICONID)
+                lIconID = Integer.Parse(lRSZW_TREENODES.ICONID)
                 If lParentKey = "" Then
-                    lNode = FavoritesTree.AddEx(Nothing, TreeAddType.taRoot, lKey, lText, lIconID, lIconID, IIf(lIsFolder, TreeNodeType.ntBoldText, TreeNodeType.ntGeneric), NodeProperties.OBJTECHNAME)
-                    lNode.Items("UID").Text = NodeProperties.OBJUID
-                    lNode.Items("Techname").Text = NodeProperties.OBJTECHNAME
-                    If NodeProperties.ISFOLDER = "" Then
+                    lNode = FavoritesTree.AddEx(Nothing, TreeAddType.taRoot, lKey, lText, lIconID, lIconID, IIf(lIsFolder, TreeNodeType.ntBoldText, TreeNodeType.ntGeneric), lRSZW_TREENODES.OBJTECHNAME)
+                    lNode.Items("UID").Text = lRSZW_TREENODES.OBJUID
+                    lNode.Items("Techname").Text = lRSZW_TREENODES.OBJTECHNAME
+                    If lRSZW_TREENODES.ISFOLDER = "" Then
                         lNode.IsFolder = False
                     End If
                 Else
@@ -273,10 +273,10 @@ Partial Friend Class FavoritesTreeForm
                     ' is not a folder is skipped, and so are all its descendants.
                     lParent = FavoritesTree.GetNodeByKey(lParentKey)
                     If Not lParent Is Nothing Then
-                        lNode = FavoritesTree.AddEx(lParent, TreeAddType.taChild, lKey, lText, lIconID, lIconID, IIf(lIsFolder, TreeNodeType.ntBoldText, TreeNodeType.ntGeneric), NodeProperties.OBJTECHNAME)
+                        lNode = FavoritesTree.AddEx(lParent, TreeAddType.taChild, lKey, lText, lIconID, lIconID, IIf(lIsFolder, TreeNodeType.ntBoldText, TreeNodeType.ntGeneric), lRSZW_TREENODES.OBJTECHNAME)
                         lNode.EnsureVisible()
-                        lNode.Items("UID").Text = NodeProperties.OBJUID
-                        lNode.Items("Techname").Text = NodeProperties.OBJTECHNAME
+                        lNode.Items("UID").Text = lRSZW_TREENODES.OBJUID
+                        lNode.Items("Techname").Text = lRSZW_TREENODES.OBJTECHNAME
                     Else
                         lNode = Nothing
                     End If
@@ -374,15 +374,15 @@ Partial Friend Class FavoritesTreeForm
     End Sub
     Private Sub DeleteNodeFrontend()
 
-        Dim lTemp As IBExTreeNode
+        Dim lSelectedNode As IBExTreeNode
 
-        ' Keep the node in lTemp because FavoritesTree_SelChange below replaces pSelectedNode with
-        ' the parent. The parent is selected before removal so pSelectedNode never refers to a
-        ' removed node.
-        lTemp = pSelectedNode
+        ' Keep the node in lSelectedNode because FavoritesTree_SelChange below replaces
+        ' pSelectedNode with the parent. The parent is selected before removal so pSelectedNode
+        ' never refers to a removed node.
+        lSelectedNode = pSelectedNode
         pSelectedNode.Parent.Selected = True
         FavoritesTree_SelChange(pSelectedNode.Parent, 0)
-        lTemp.Remove()
+        lSelectedNode.Remove()
 
     End Sub
 
