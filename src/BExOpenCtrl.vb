@@ -683,18 +683,13 @@ Friend Class BExOpenCtrl
         Dim eSuccessful As Integer, i As Integer
         Dim lRSZW_IPAR_OOBJGET As com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
         Dim lRSZW_PROPERTIES As com.sap.bi.et.Communication.RZX2.RSZW_PROPERTIES
-        Dim lTreeItem As TreeItem
 
         'define the tables for property
-        lTreeItem = New TreeItem
         etNodes = New com.sap.bi.et.Communication.RZX2.RSZW_TREENODESTable
         iFilter = New com.sap.bi.et.Communication.RZX2.RSZW_FILTERTable
-        lRSZW_IPAR_OOBJGET = New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
-        lRSZW_PROPERTIES = New com.sap.bi.et.Communication.RZX2.RSZW_PROPERTIES
         itObject = New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGETTable
         etProperties = New com.sap.bi.et.Communication.RZX2.RSZW_PROPERTIESTable
         etEparObj = New com.sap.bi.et.Communication.RZX2.RSZW_EPAR_OOBJGETTable
-        etNodes = New com.sap.bi.et.Communication.RZX2.RSZW_TREENODESTable
 
         If pSelectedNode Is Nothing Then Exit Sub
         'Get the selected node in the properties grid
@@ -1196,7 +1191,6 @@ Friend Class BExOpenCtrl
         Dim etProperties As com.sap.bi.et.Communication.RZX2.RSZW_PROPERTIESTable
         Dim itObject As com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGETTable
         Dim lRSZW_IPAR_OOBJGET As com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
-        Dim lRZX2rfc As com.sap.bi.et.Communication.RZX2rfc
 
         'define the tables for property
         itObject = New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGETTable
@@ -1204,7 +1198,6 @@ Friend Class BExOpenCtrl
         etProperties = New com.sap.bi.et.Communication.RZX2.RSZW_PROPERTIESTable
         etEparObj = New com.sap.bi.et.Communication.RZX2.RSZW_EPAR_OOBJGETTable
         etNodes = New com.sap.bi.et.Communication.RZX2.RSZW_TREENODESTable
-        lRZX2rfc = New com.sap.bi.et.Communication.RZX2rfc
 
         'display nodes in the tree view
         TreeView(2)
@@ -2266,8 +2259,6 @@ Friend Class BExOpenCtrl
         lFolder = iNewFolder.ISFOLDER = "X" Or iNewFolder.ISFOLDER = "1"
         lExpander = iNewFolder.EXPANDER = "X" Or iNewFolder.EXPANDER = "1"
         lExpanded = iNewFolder.EXPANDED = "X" Or iNewFolder.EXPANDED = "1"
-
-        lIconNumber = lIconNumber
 
         ' pSelectedNode must be set. An empty key adds the folder at top level; otherwise the
         ' folder is inserted relative to the selected node. The new folder is then selected,

@@ -157,7 +157,6 @@ Partial Friend Class BExOpenForm
     ''' </summary>
     Private Sub cmdOK_Click(ByVal iEventSender As Object, ByVal iEventArgs As EventArgs) Handles cmdOK.Click
         Dim tNodes As New RZX2.RSZW_TREENODESTable
-        Dim tFilteredNodes As New RZX2.RSZW_TREENODESTable
         Dim tNode As RZX2.RSZW_TREENODES
         Dim nameFoundCounter As Integer
 
@@ -171,8 +170,7 @@ Partial Friend Class BExOpenForm
             ' object is clicked.
             If pManualInput = True Then
                 DoSearch(tNodes)
-                tFilteredNodes = tNodes
-                For Each tNode In tFilteredNodes
+                For Each tNode In tNodes
                     ' Only non-folder rows count as matches; an ISFOLDER of "0" or empty both
                     ' mean an object.
                     If tNode.ISFOLDER = "0" Or tNode.ISFOLDER = "" Then
@@ -224,8 +222,7 @@ Partial Friend Class BExOpenForm
         If pObjectType = "QU" Or pObjectType = "DP" Or pObjectType = "AL" Or pObjectType = "VW" Then
             pSelectedItem.SAPGuid = pSelectedItem.UID
         ElseIf pObjectType = "IC" Or pObjectType = "CR" Or pObjectType = "WB" Or pObjectType = "IL" _
-            Or pObjectType = "HT" Or pObjectType = "IT" Or pObjectType = "UR" Or pObjectType = "MA" _
-            Or pObjectType = "UR" Or pObjectType = "MA" Then
+            Or pObjectType = "HT" Or pObjectType = "IT" Or pObjectType = "UR" Or pObjectType = "MA" Then
             pSelectedItem.SAPGuid = pSelectedItem.Techname
         End If
         'HT ,IT ,UR
@@ -284,13 +281,11 @@ Partial Friend Class BExOpenForm
 
 
     Private Sub BExOpenForm_Closing(ByVal eventSender As Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim Cancel As Boolean = iEventArgs.Cancel
         ' Still 2 means no button ended the dialog, so closing by the window's X is reported
         ' as a cancel.
         If pOKCode = 2 Then
             pOKCode = 1 'Form was closed by Windows-Close (x) instead of COMMAND_BUTTONs
         End If
-        iEventArgs.Cancel = Cancel
     End Sub
 
     ''' <summary>

@@ -220,7 +220,6 @@ Partial Friend Class BExSaveForm
 
 		CheckSelectedObject = lResult
 		Me.ocxOpenCtrl.interruptedByServer = False
-		Me.ocxOpenCtrl.interruptedByServer = False
 	End Function
 
 	Private Sub ctlDescription_Change() Handles ctlDescription.Changed
@@ -276,7 +275,6 @@ Partial Friend Class BExSaveForm
 		End If
 		'Only allow alphanummeric chars and _
 		lContinue = KeyAscii >= 65 And KeyAscii <= 90 Or _
-		            KeyAscii >= 65 And KeyAscii <= 90 Or _
 		            KeyAscii >= 97 And KeyAscii <= 122 Or _
 		            KeyAscii >= 48 And KeyAscii <= 57 Or _
 		            KeyAscii = 8 Or _
@@ -401,9 +399,6 @@ Partial Friend Class BExSaveForm
 
 	Private Sub BExSaveForm_Closing(ByVal iEventSender As System.Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
-		' The cancel flag is read and written back unchanged; closing is never blocked here.
-		Dim lCancel As Boolean = iEventArgs.Cancel
-
 		' Closing the window while still undecided counts as a cancel, so the caller gets
 		' OKCode 1 and an emptied SavedObject, as with the Cancel button.
 		If pOKCode = 2 Then
@@ -414,8 +409,6 @@ Partial Friend Class BExSaveForm
 			pSavedObject.Node = ""
 			pSavedObject.Role = ""
 		End If
-
-		iEventArgs.Cancel = lCancel
 	End Sub
 
 	Private Sub OcxOpenCtrl_MenuFolderCreateClicked() Handles ocxOpenCtrl.MenuFolderCreateClicked

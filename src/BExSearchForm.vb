@@ -264,12 +264,6 @@ Friend Class BExSearchForm
 		Me.Close()
 	End Sub	
 	
-	Private Sub BExSearchForm_Closing(ByVal iEventSender As System.Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-		Dim Cancel As Boolean = iEventArgs.Cancel
-		'cancel loading of this form
-		iEventArgs.Cancel = Cancel
-	End Sub		
-	
 	Private Sub BExSearchForm_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Closed
 		pGlobalData = Nothing
 	End Sub

@@ -54,11 +54,4 @@ Friend Class DeleteQuestionForm
         rdbDeleteFromRole.Text = BExTextPool.R3Text("ID_OS30_RDB_FROM_ROLE", "Delete only the reference in your role/favorite")
 	End Sub
 
-    Private Sub DeleteQuestionForm_Closing(ByVal iEventSender As Object, ByVal cEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-
-        cEventArgs.Cancel = cEventArgs.Cancel
-
-
-    End Sub
-
 End Class

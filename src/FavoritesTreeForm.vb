@@ -171,8 +171,6 @@ Partial Friend Class FavoritesTreeForm
         lNodeHasChildren = (cNewFolder.EXPANDER = "X") Or (cNewFolder.EXPANDER = "1")
         lExpanded = (cNewFolder.EXPANDED = "X") Or (cNewFolder.EXPANDED = "1")
 
-        lIconID = lIconID
-
         ' An empty key on the selected node puts the new folder at root level.
         If pSelectedNode.Key = "" Then
             lNode = FavoritesTree.AddEx(Nothing, TreeAddType.taRoot, lKey, lText, lIconID, lIconID, TreeNodeType.ntBoldText, cNewFolder.OBJTECHNAME)
@@ -309,15 +307,11 @@ Partial Friend Class FavoritesTreeForm
 
     Private Sub FavoritesTreeForm_Closing(ByVal iEventSender As Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
-        Dim cc As Boolean
-
-        cc = iEventArgs.Cancel
         ' Only the still-open state is mapped to Cancel, so a code already set by OK or Cancel
         ' survives the close.
         If pOKCode = 2 Then
             pOKCode = 1
         End If
-        iEventArgs.Cancel = cc
     End Sub
 
     Private Sub ocxToolbar_ButtonClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ocxToolBar.ButtonClick
@@ -335,7 +329,6 @@ Partial Friend Class FavoritesTreeForm
 
         Dim lRSZW_TREENODE As RZX2.RSZW_TREENODESTable
         Dim lIMP_NodeProperties As RZX2.RZX2_IPAR_NODE_PROPERTIESTable
-        Dim lRSZW_TREENODES As RZX2.RSZW_TREENODES
         Dim lRC As Integer
         Dim lEXP_NodeProperties As RZX2.RZX2_EPAR_NODE_PROPERTIESTable
         Dim NodeProperties As RZX2.RZX2_IPAR_NODE_PROPERTIES

@@ -1,7 +1,6 @@
 Option Explicit On
 
 Imports System.Windows.Forms
-Imports System.ComponentModel
 Imports com.sap.bi.et.Communication
 Friend Class FolderNameForm
 	Inherits System.Windows.Forms.Form
@@ -38,8 +37,6 @@ Friend Class FolderNameForm
 	
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
 		
-		Dim Response As MsgBoxResult
-		
 		'Verify if user has entered a Folder name
 		If Trim(ctlFolderName.Text) = "" Then
 			' A name of only spaces counts as empty, so the dialog stays open and OKCode keeps its
@@ -60,10 +57,5 @@ Friend Class FolderNameForm
         lblFolderCreate.Text = BExTextPool.R3Text("ID_OS30_INPUT_FOLDER_NAME", "Folder name")
         cmdOK.Text = BExTextPool.R3Text("ID_OS30_CMD_GO", "Ok")
         cmdCancel.Text = BExTextPool.R3Text("ID_OS30_CMD_CANCEL", "Cancel")
-	End Sub
-
-	Private Sub FolderNameForm_Closing(ByVal eventSender As Object, ByVal iEventArgs As CancelEventArgs) Handles MyBase.Closing
-		Dim Cancel As System.Boolean = iEventArgs.Cancel
-		iEventArgs.Cancel = Cancel
 	End Sub
 End Class

@@ -116,14 +116,9 @@ Friend Class RolesTreeForm
     End Sub
 
 
-    Private Sub RolesTreeForm_Closing(ByVal iEventSender As Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        iEventArgs.Cancel = iEventArgs.Cancel
-    End Sub
-
     Private Sub RolesTree_ExpandNoChildren(ByVal iNodeKey As String)
         Dim lEtNodes As RZX2.RSZW_TREENODESTable
         Dim lEtResultProps As RZX2.RSZW_PROPERTIESTable
-        Dim lOBJVIEW As Object
         Dim lMSGNO As Integer
         Dim lIS_ACTIVE As RZX2.RSZW_EPAR_OOBJGETTable
         Dim lEtFilters As RZX2.RSZW_FILTERTable
@@ -132,11 +127,8 @@ Friend Class RolesTreeForm
         lEtResultProps = New RZX2.RSZW_PROPERTIESTable
         lEtFilters = New RZX2.RSZW_FILTERTable
 
-        Dim lType As Object
         Dim lNode As IBExTreeNode
         Dim lIOBJGET_Line As RZX2.RSZW_IPAR_OOBJGET
-        Dim lIOBJGET_UID As Object
-        Dim lTreeItem As TreeItem = New TreeItem
         ' DoEvents makes the wait cursor show before the blocking server call below.
         Wait(True)
         System.Windows.Forms.Application.DoEvents()
