@@ -384,15 +384,7 @@ Partial Friend Class BExOpenForm
 
 
     Private Sub picFooter_Resize(ByVal iEventSender As Object, ByVal iEventArgs As EventArgs) Handles picFooter.Resize
-        If ctlSearchTxt.Visible = False Then
-        Else
-        End If
-        If ctlSearchTxt.Visible = False Then
-            cmdCancel.Top = 40
-        Else
-            cmdCancel.Top = 40
-
-        End If
+        cmdCancel.Top = 40
     End Sub
 
     ''' <summary>
