@@ -425,10 +425,10 @@ Friend Class BExOpenCtrl
         '*************************************************************************************************************
         'Delete all nodes in all trees
         '*************************************************************************************************************
-        ocxTreeAr(2).ClearButHeader()
-        ocxTreeAr(0).ClearButHeader()
-        ocxTreeAr(3).ClearButHeader()
-        ocxTreeAr(4).ClearButHeader()
+        ocxTreeAr(BExOpenGlobals.gcTreeViewRoles).ClearButHeader()
+        ocxTreeAr(BExOpenGlobals.gcTreeViewHistory).ClearButHeader()
+        ocxTreeAr(BExOpenGlobals.gcTreeViewFavorites).ClearButHeader()
+        ocxTreeAr(BExOpenGlobals.gcTreeViewInfoAreas).ClearButHeader()
         dtaPROPERTIES.Clear()
     End Sub
 
@@ -796,23 +796,23 @@ Friend Class BExOpenCtrl
     End Sub
 
     Private Sub ocxTree_0_ContextMenuNode(ByVal iSender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree0.ContextMenuNode
-        ocxTree_ContextMenuNode(0, iArgs.Node.Key, iArgs.MousePt)
+        ocxTree_ContextMenuNode(BExOpenGlobals.gcTreeViewHistory, iArgs.Node.Key, iArgs.MousePt)
     End Sub
 
     Private Sub ocxTree_1_ContextMenuNode(ByVal sender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree1.ContextMenuNode
-        ocxTree_ContextMenuNode(1, iArgs.Node.Key, iArgs.MousePt)
+        ocxTree_ContextMenuNode(BExOpenGlobals.gcTreeViewSearch, iArgs.Node.Key, iArgs.MousePt)
     End Sub
 
     Private Sub ocxTree_2_ContextMenuNode(ByVal sender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree2.ContextMenuNode
-        ocxTree_ContextMenuNode(2, iArgs.Node.Key, iArgs.MousePt)
+        ocxTree_ContextMenuNode(BExOpenGlobals.gcTreeViewRoles, iArgs.Node.Key, iArgs.MousePt)
     End Sub
 
     Private Sub ocxTree_3_ContextMenuNode(ByVal sender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree3.ContextMenuNode
-        ocxTree_ContextMenuNode(3, iArgs.Node.Key, iArgs.MousePt)
+        ocxTree_ContextMenuNode(BExOpenGlobals.gcTreeViewFavorites, iArgs.Node.Key, iArgs.MousePt)
     End Sub
 
     Private Sub ocxTree_4_ContextMenuNode(ByVal sender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree4.ContextMenuNode
-        ocxTree_ContextMenuNode(4, iArgs.Node.Key, iArgs.MousePt)
+        ocxTree_ContextMenuNode(BExOpenGlobals.gcTreeViewInfoAreas, iArgs.Node.Key, iArgs.MousePt)
     End Sub
 
     Private Sub ocxTree_ContextMenuNode(ByVal iIndex As Short, ByVal iKey As String, ByVal iPt As System.Drawing.Point)
@@ -911,46 +911,46 @@ Friend Class BExOpenCtrl
         ' ----------------------------------------------------------------
 
         ' only the visible tree is sorted
-        If _ocxTree0.Visible Then ocxTree_HeaderClick(0, 1, "0")
-        If _ocxTree1.Visible Then ocxTree_HeaderClick(1, 1, "0")
-        If _ocxTree2.Visible Then ocxTree_HeaderClick(2, 1, "0")
-        If _ocxTree3.Visible Then ocxTree_HeaderClick(3, 1, "0")
-        If _ocxTree4.Visible Then ocxTree_HeaderClick(4, 1, "0")
+        If _ocxTree0.Visible Then ocxTree_HeaderClick(BExOpenGlobals.gcTreeViewHistory, 1, "0")
+        If _ocxTree1.Visible Then ocxTree_HeaderClick(BExOpenGlobals.gcTreeViewSearch, 1, "0")
+        If _ocxTree2.Visible Then ocxTree_HeaderClick(BExOpenGlobals.gcTreeViewRoles, 1, "0")
+        If _ocxTree3.Visible Then ocxTree_HeaderClick(BExOpenGlobals.gcTreeViewFavorites, 1, "0")
+        If _ocxTree4.Visible Then ocxTree_HeaderClick(BExOpenGlobals.gcTreeViewInfoAreas, 1, "0")
     End Sub
 
     Private Sub ocxTree_0_HeaderClick(ByVal iSender As Object, ByVal iArgs As IBExTreeColumnEventArgs) Handles _ocxTree0.HeaderClick
         '****************************************************************************************************
         ' Header Click event
         '****************************************************************************************************
-        ocxTree_HeaderClick(0, iArgs.ColumnIndex, iArgs.ColumnName)
+        ocxTree_HeaderClick(BExOpenGlobals.gcTreeViewHistory, iArgs.ColumnIndex, iArgs.ColumnName)
     End Sub
 
     Private Sub ocxTree_1_HeaderClick(ByVal iSender As Object, ByVal iArgs As IBExTreeColumnEventArgs) Handles _ocxTree1.HeaderClick
         '****************************************************************************************************
         ' Header Click event
         '****************************************************************************************************
-        ocxTree_HeaderClick(1, iArgs.ColumnIndex, iArgs.ColumnName)
+        ocxTree_HeaderClick(BExOpenGlobals.gcTreeViewSearch, iArgs.ColumnIndex, iArgs.ColumnName)
     End Sub
 
     Private Sub ocxTree_2_HeaderClick(ByVal iSender As Object, ByVal iArgs As IBExTreeColumnEventArgs) Handles _ocxTree2.HeaderClick
         '****************************************************************************************************
         ' Header Click event
         '****************************************************************************************************
-        ocxTree_HeaderClick(2, iArgs.ColumnIndex, iArgs.ColumnName)
+        ocxTree_HeaderClick(BExOpenGlobals.gcTreeViewRoles, iArgs.ColumnIndex, iArgs.ColumnName)
     End Sub
 
     Private Sub ocxTree_3_HeaderClick(ByVal iSender As Object, ByVal iArgs As IBExTreeColumnEventArgs) Handles _ocxTree3.HeaderClick
         '****************************************************************************************************
         ' Header Click event
         '****************************************************************************************************
-        ocxTree_HeaderClick(3, iArgs.ColumnIndex, iArgs.ColumnName)
+        ocxTree_HeaderClick(BExOpenGlobals.gcTreeViewFavorites, iArgs.ColumnIndex, iArgs.ColumnName)
     End Sub
 
     Private Sub ocxTree_4_HeaderClick(ByVal sender As Object, ByVal iArgs As IBExTreeColumnEventArgs) Handles _ocxTree4.HeaderClick
         '****************************************************************************************************
         ' Header Click event
         '****************************************************************************************************
-        ocxTree_HeaderClick(4, iArgs.ColumnIndex, iArgs.ColumnName)
+        ocxTree_HeaderClick(BExOpenGlobals.gcTreeViewInfoAreas, iArgs.ColumnIndex, iArgs.ColumnName)
     End Sub
 
     Private Sub ocxTree_HeaderClick(ByRef index As Short, ByVal HeaderNo As Integer, ByVal iHeaderName As String)
@@ -971,21 +971,21 @@ Friend Class BExOpenCtrl
         '****************************************************************************************************
         'Node Clicked - select object
         '****************************************************************************************************
-        ocxTree_NodeClick(0, iArgs.Node)
+        ocxTree_NodeClick(BExOpenGlobals.gcTreeViewHistory, iArgs.Node)
     End Sub
 
     Private Sub ocxTree_1_NodeClick(ByVal sender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree1.NodeClick
         '****************************************************************************************************
         'Node Clicked - select object
         '****************************************************************************************************
-        ocxTree_NodeClick(1, iArgs.Node)
+        ocxTree_NodeClick(BExOpenGlobals.gcTreeViewSearch, iArgs.Node)
     End Sub
 
     Private Sub ocxTree_2_NodeClick(ByVal sender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree2.NodeClick
         '****************************************************************************************************
         'Node Clicked - select object
         '****************************************************************************************************
-        ocxTree_NodeClick(2, iArgs.Node)
+        ocxTree_NodeClick(BExOpenGlobals.gcTreeViewRoles, iArgs.Node)
 
     End Sub
 
@@ -993,14 +993,14 @@ Friend Class BExOpenCtrl
         '****************************************************************************************************
         'Node Clicked - select object
         '****************************************************************************************************
-        ocxTree_NodeClick(3, iArgs.Node)
+        ocxTree_NodeClick(BExOpenGlobals.gcTreeViewFavorites, iArgs.Node)
     End Sub
 
     Private Sub ocxTree_4_NodeClick(ByVal sender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree4.NodeClick
         '****************************************************************************************************
         'Node Clicked - select object
         '****************************************************************************************************
-        ocxTree_NodeClick(4, iArgs.Node)
+        ocxTree_NodeClick(BExOpenGlobals.gcTreeViewInfoAreas, iArgs.Node)
     End Sub
 
 
@@ -1019,35 +1019,35 @@ Friend Class BExOpenCtrl
         '****************************************************************************************************
         'Node Double Clicked - Same as ok for History tab
         '****************************************************************************************************
-        ocxTree_NodeDblClick(0, iArgs.Node)
+        ocxTree_NodeDblClick(BExOpenGlobals.gcTreeViewHistory, iArgs.Node)
     End Sub
 
     Private Sub ocxTree_1_NodeDblClick(ByVal sender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree1.NodeDblClick
         '****************************************************************************************************
         'Node Double Clicked - select object and open it
         '****************************************************************************************************
-        ocxTree_NodeDblClick(1, iArgs.Node)
+        ocxTree_NodeDblClick(BExOpenGlobals.gcTreeViewSearch, iArgs.Node)
     End Sub
 
     Private Sub ocxTree_2_NodeDblClick(ByVal sender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree2.NodeDblClick
         '****************************************************************************************************
         'Node Double Clicked - select object and open it
         '****************************************************************************************************
-        ocxTree_NodeDblClick(2, iArgs.Node)
+        ocxTree_NodeDblClick(BExOpenGlobals.gcTreeViewRoles, iArgs.Node)
     End Sub
 
     Private Sub ocxTree_3_NodeDblClick(ByVal sender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree3.NodeDblClick
         '****************************************************************************************************
         'Node Double Clicked - select object and open it
         '****************************************************************************************************
-        ocxTree_NodeDblClick(3, iArgs.Node)
+        ocxTree_NodeDblClick(BExOpenGlobals.gcTreeViewFavorites, iArgs.Node)
     End Sub
 
     Private Sub ocxTree_4_NodeDblClick(ByVal sender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree4.NodeDblClick
         '****************************************************************************************************
         'Node Double Clicked - select object and open it
         '****************************************************************************************************
-        ocxTree_NodeDblClick(4, iArgs.Node)
+        ocxTree_NodeDblClick(BExOpenGlobals.gcTreeViewInfoAreas, iArgs.Node)
     End Sub
 
     ''' <summary>
@@ -1074,35 +1074,35 @@ Friend Class BExOpenCtrl
         '****************************************************************************************************
         'Select Change 
         '****************************************************************************************************
-        ocxTree_SelChange(0, iArgs.Node, iArgs.ItemIndex)
+        ocxTree_SelChange(BExOpenGlobals.gcTreeViewHistory, iArgs.Node, iArgs.ItemIndex)
     End Sub
 
     Private Sub ocxTree_1_SelChange(ByVal sender As Object, ByVal iArgs As IBExTreeItemEventArgs) Handles _ocxTree1.SelChange
         '****************************************************************************************************
         'Select Change 
         '****************************************************************************************************
-        ocxTree_SelChange(1, iArgs.Node, iArgs.ItemIndex)
+        ocxTree_SelChange(BExOpenGlobals.gcTreeViewSearch, iArgs.Node, iArgs.ItemIndex)
     End Sub
 
     Private Sub ocxTree_2_SelChange(ByVal sender As Object, ByVal iArgs As IBExTreeItemEventArgs) Handles _ocxTree2.SelChange
         '****************************************************************************************************
         'Select Change 
         '****************************************************************************************************
-        ocxTree_SelChange(2, iArgs.Node, iArgs.ItemIndex)
+        ocxTree_SelChange(BExOpenGlobals.gcTreeViewRoles, iArgs.Node, iArgs.ItemIndex)
     End Sub
 
     Private Sub ocxTree_3_SelChange(ByVal sender As Object, ByVal iArgs As IBExTreeItemEventArgs) Handles _ocxTree3.SelChange
         '****************************************************************************************************
         'Select Change 
         '****************************************************************************************************
-        ocxTree_SelChange(3, iArgs.Node, iArgs.ItemIndex)
+        ocxTree_SelChange(BExOpenGlobals.gcTreeViewFavorites, iArgs.Node, iArgs.ItemIndex)
     End Sub
 
     Private Sub ocxTree_4_SelChange(ByVal sender As Object, ByVal iArgs As IBExTreeItemEventArgs) Handles _ocxTree4.SelChange
         '****************************************************************************************************
         'Select Change 
         '****************************************************************************************************
-        ocxTree_SelChange(4, iArgs.Node, iArgs.ItemIndex)
+        ocxTree_SelChange(BExOpenGlobals.gcTreeViewInfoAreas, iArgs.Node, iArgs.ItemIndex)
     End Sub
 
     Private Sub ocxTree_SelChange(ByRef iIndex As Short, ByVal iNode As IBExTreeNode, ByVal iIndex2 As Integer)
@@ -1127,7 +1127,7 @@ Friend Class BExOpenCtrl
         If pOpenMode Then
             If iNode.IsFolder Then 'foldernode 
                 'User may only select folders of the InfoAreas
-                If iNode.Items("ObjType").Text = "IC" And pTreeView = 4 Then
+                If iNode.Items("ObjType").Text = "IC" And pTreeView = BExOpenGlobals.gcTreeViewInfoAreas Then
                     pSelectedNode = iNode
                 Else
                     iNode.Selected = False
@@ -1200,7 +1200,7 @@ Friend Class BExOpenCtrl
         etNodes = New com.sap.bi.et.Communication.RZX2.RSZW_TREENODESTable
 
         'display nodes in the tree view
-        TreeView(2)
+        TreeView(BExOpenGlobals.gcTreeViewRoles)
 
         ' A cached tree is only shown again. SimulateNodeChange runs the selection logic for
         ' its selected node, so pSelectedNode, the properties timer and TreeNodeClicked match
@@ -1237,9 +1237,9 @@ Friend Class BExOpenCtrl
         End If
 
         ' Draw the nodes in the tree.
-        ocxTreeAr(2).ScreenUpdate = False
-        ocxTreeAr(2).ClearButHeader()
-        ShowFoundNodes(etNodes, 2)
+        ocxTreeAr(BExOpenGlobals.gcTreeViewRoles).ScreenUpdate = False
+        ocxTreeAr(BExOpenGlobals.gcTreeViewRoles).ClearButHeader()
+        ShowFoundNodes(etNodes, BExOpenGlobals.gcTreeViewRoles)
         ' Set only after a successful load, so a failed call is retried the next time Roles is
         ' shown.
         pRolesLoaded = True
@@ -1356,21 +1356,21 @@ Friend Class BExOpenCtrl
         '****************************************************************************************************
         ' Read all children of a node.
         '****************************************************************************************************
-        ocxTree_ExpandNoChildren(0, iArgs.Node.Key)
+        ocxTree_ExpandNoChildren(BExOpenGlobals.gcTreeViewHistory, iArgs.Node.Key)
     End Sub
 
     Private Sub ocxTree_1_ExpandNoChildren(ByVal iSender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree1.ExpandNoChildren
         '****************************************************************************************************
         ' Read all children of a node.
         '****************************************************************************************************
-        ocxTree_ExpandNoChildren(1, iArgs.Node.Key)
+        ocxTree_ExpandNoChildren(BExOpenGlobals.gcTreeViewSearch, iArgs.Node.Key)
     End Sub
 
     Private Sub ocxTree_2_ExpandNoChildren(ByVal iSender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree2.ExpandNoChildren
         '****************************************************************************************************
         ' Read all children of a node.
         '****************************************************************************************************
-        ocxTree_ExpandNoChildren(2, iArgs.Node.Key)
+        ocxTree_ExpandNoChildren(BExOpenGlobals.gcTreeViewRoles, iArgs.Node.Key)
 
     End Sub
 
@@ -1378,14 +1378,14 @@ Friend Class BExOpenCtrl
         '****************************************************************************************************
         ' Read all children of a node.
         '****************************************************************************************************
-        ocxTree_ExpandNoChildren(3, iArgs.Node.Key)
+        ocxTree_ExpandNoChildren(BExOpenGlobals.gcTreeViewFavorites, iArgs.Node.Key)
     End Sub
 
     Private Sub ocxTree_4_ExpandNoChildren(ByVal iSender As Object, ByVal iArgs As IBExTreeNodeEventArgs) Handles _ocxTree4.ExpandNoChildren
         '****************************************************************************************************
         ' Read all children of a node.
         '****************************************************************************************************
-        ocxTree_ExpandNoChildren(4, iArgs.Node.Key)
+        ocxTree_ExpandNoChildren(BExOpenGlobals.gcTreeViewInfoAreas, iArgs.Node.Key)
     End Sub
 
     Private Sub ocxTree_ExpandNoChildren(ByVal iIndex As Short, ByVal iNodeKey As String)
@@ -1407,7 +1407,7 @@ Friend Class BExOpenCtrl
         If interruptedByServer Then Exit Sub
         ' Only the Roles (2) and InfoAreas (4) trees load children on demand, and InfoCatalog
         ' and alert types never do.
-        If Not (pTreeView = 4) And Not (pTreeView = 2) Then Exit Sub
+        If Not (pTreeView = BExOpenGlobals.gcTreeViewInfoAreas) And Not (pTreeView = BExOpenGlobals.gcTreeViewRoles) Then Exit Sub
 
         If pObjectType = "AL" Or pObjectType = "IC" Then
             Exit Sub
@@ -1429,9 +1429,9 @@ Friend Class BExOpenCtrl
 
         ' Children are requested with the same view code that the initial load of the tree
         ' used: 04 as in DisplayRoles, 06 as in DisplayFolders.
-        If pTreeView = 2 Then
+        If pTreeView = BExOpenGlobals.gcTreeViewRoles Then
             lRSZW_IPAR_OOBJGET.OBJVIEW = "04"
-        ElseIf pTreeView = 4 Then
+        ElseIf pTreeView = BExOpenGlobals.gcTreeViewInfoAreas Then
             lRSZW_IPAR_OOBJGET.OBJVIEW = "06"
         End If
 
@@ -1490,7 +1490,7 @@ Friend Class BExOpenCtrl
         etEparObj = New com.sap.bi.et.Communication.RZX2.RSZW_EPAR_OOBJGETTable
         etNodes = New com.sap.bi.et.Communication.RZX2.RSZW_TREENODESTable
 
-        TreeView(4)
+        TreeView(BExOpenGlobals.gcTreeViewInfoAreas)
 
         If pInfoAreasLoaded Then
             SimulateNodeChange()
@@ -1521,8 +1521,8 @@ Friend Class BExOpenCtrl
         End If
 
         ' Draw the nodes in the tree.
-        ocxTreeAr(4).ScreenUpdate = False
-        ocxTreeAr(4).ClearButHeader()
+        ocxTreeAr(BExOpenGlobals.gcTreeViewInfoAreas).ScreenUpdate = False
+        ocxTreeAr(BExOpenGlobals.gcTreeViewInfoAreas).ClearButHeader()
 
         ' expand False so that an empty result shows the placeholder row.
         FillTree(etNodes, False)
@@ -1532,7 +1532,7 @@ Friend Class BExOpenCtrl
     End Sub
 
     Private Sub DisplayHistory(Optional ByRef eNothingfound As Boolean = False)
-        TreeView(0)
+        TreeView(BExOpenGlobals.gcTreeViewHistory)
         GetAndShowHistory(Nothing, eNothingfound)
     End Sub
 
@@ -1604,7 +1604,7 @@ Friend Class BExOpenCtrl
         ' row for it.
         If etNodes.Count = 0 Then eNothingfound = True
 
-        ShowFoundNodes(etNodes, 0)
+        ShowFoundNodes(etNodes, BExOpenGlobals.gcTreeViewHistory)
         RaiseEvent Wait(False)
         interruptedByServer = False
         'Initialization flag
@@ -1618,7 +1618,7 @@ Friend Class BExOpenCtrl
         ' If favorites are already read once, favorites are displayed.
         ' iFavoriteObject - Specifies the tree from which the objects are to be selected or saved.
         '****************************************************************************************************
-        TreeView(3)
+        TreeView(BExOpenGlobals.gcTreeViewFavorites)
         GetAndShowFavorites()
     End Sub
 
@@ -1671,7 +1671,7 @@ Friend Class BExOpenCtrl
             RaiseEvent Wait(False)
         Else
 
-            ShowFoundNodes(etNodes, 3)
+            ShowFoundNodes(etNodes, BExOpenGlobals.gcTreeViewFavorites)
             interruptedByServer = False
             RaiseEvent Wait(False)
             pFavoritesLoaded = True
@@ -1776,7 +1776,7 @@ Friend Class BExOpenCtrl
         CommunicationFactory.RZX2.OpenObjectsGet(eSuccessful, eObject, eNodes, eEparObj, iFilter, eIPARObject)
         If eSuccessful <> 0 Then CommunicationFactory.HandleSubRc(eSuccessful, BExTextPool.R3Text("ID_OS30_ERR_INT", "OpenObjectsGet (Search) not successful"), True)
         ' Search results always go to tree 1 and replace whatever it held before.
-        ShowFoundNodes(eNodes, 1)
+        ShowFoundNodes(eNodes, BExOpenGlobals.gcTreeViewSearch)
         interruptedByServer = False
         RaiseEvent Wait(False)
 
@@ -1812,7 +1812,7 @@ Friend Class BExOpenCtrl
             iNodes.Add(lRSZW_TREENODES)
         End If
 
-        If pTreeView = 1 Then ocxButtonBar.ColorButton("N")
+        If pTreeView = BExOpenGlobals.gcTreeViewSearch Then ocxButtonBar.ColorButton("N")
 
 
         For Each lRSZW_TREENODES In iNodes
@@ -1883,11 +1883,11 @@ Friend Class BExOpenCtrl
         ' iView - Expected to contain any of the views(History, Favorites, Roles, Search and Infoareas) 
         '****************************************************************************************************
 
-        ocxTreeAr(1).Visible = False
-        ocxTreeAr(3).Visible = False
-        ocxTreeAr(0).Visible = False
-        ocxTreeAr(2).Visible = False
-        ocxTreeAr(4).Visible = False
+        ocxTreeAr(BExOpenGlobals.gcTreeViewSearch).Visible = False
+        ocxTreeAr(BExOpenGlobals.gcTreeViewFavorites).Visible = False
+        ocxTreeAr(BExOpenGlobals.gcTreeViewHistory).Visible = False
+        ocxTreeAr(BExOpenGlobals.gcTreeViewRoles).Visible = False
+        ocxTreeAr(BExOpenGlobals.gcTreeViewInfoAreas).Visible = False
 
         ' Clear the properties only when there's a change in the currently displayed tree
         ' From HISTROKY to HISTORY the properties remains in the grid
@@ -1923,7 +1923,7 @@ Friend Class BExOpenCtrl
         ' dialog that chooses between deleting completely and removing only the link. Views
         ' are always deleted completely. Other types only lose the link, after a yes/no
         ' question.
-        If pTreeView = 2 Or pTreeView = 3 Then
+        If pTreeView = BExOpenGlobals.gcTreeViewRoles Or pTreeView = BExOpenGlobals.gcTreeViewFavorites Then
             If pObjectType = "QU" Or pObjectType = "DP" Or pObjectType = "HT" Or pObjectType = "IL" Then
                 lDeleteDialogForm = New DeleteQuestionForm
                 lDeleteDialogForm.ShowDialog()
@@ -1947,19 +1947,19 @@ Friend Class BExOpenCtrl
             Else
                 DeleteObjectFromRoles(eSuccessful, True)
             End If
-        ElseIf (pTreeView = 4 Or pTreeView = 0) And (pObjectType = "QU" Or pObjectType = "DP" Or pObjectType = "VW" Or pObjectType = "HT" Or pObjectType = "IL" Or pObjectType = "WB") Then
+        ElseIf (pTreeView = BExOpenGlobals.gcTreeViewInfoAreas Or pTreeView = BExOpenGlobals.gcTreeViewHistory) And (pObjectType = "QU" Or pObjectType = "DP" Or pObjectType = "VW" Or pObjectType = "HT" Or pObjectType = "IL" Or pObjectType = "WB") Then
             'Delete object of InfoArea and workbook
             DeleteObjectCompletely(eSuccessful, True)
         End If
 
         ' Favorites and Roles are rebuilt from the server after any delete attempt in them,
         ' whatever the outcome.
-        If pTreeView = 3 Then
+        If pTreeView = BExOpenGlobals.gcTreeViewFavorites Then
             pFavoritesLoaded = False
             DisplayFavorites()
         End If
 
-        If pTreeView = 2 Then
+        If pTreeView = BExOpenGlobals.gcTreeViewRoles Then
             pRolesLoaded = False
             DisplayRoles()
         End If
@@ -1974,8 +1974,8 @@ Friend Class BExOpenCtrl
         IsDeleteActive = False
         ' Favorites and Roles always allow deletion. History and InfoAreas allow it only for
         ' the listed types.
-        If pTreeView = 3 Or pTreeView = 2 Then IsDeleteActive = True
-        If (pTreeView = 4 Or pTreeView = 0) And (pObjectType = "QU" Or pObjectType = "DP" Or pObjectType = "VW" Or pObjectType = "HT" Or pObjectType = "IL") Then
+        If pTreeView = BExOpenGlobals.gcTreeViewFavorites Or pTreeView = BExOpenGlobals.gcTreeViewRoles Then IsDeleteActive = True
+        If (pTreeView = BExOpenGlobals.gcTreeViewInfoAreas Or pTreeView = BExOpenGlobals.gcTreeViewHistory) And (pObjectType = "QU" Or pObjectType = "DP" Or pObjectType = "VW" Or pObjectType = "HT" Or pObjectType = "IL") Then
             IsDeleteActive = True
         End If
 
@@ -2006,9 +2006,9 @@ Friend Class BExOpenCtrl
         ' dialog.
         If iSafetyQuestion Then
             ' Ask user for safety 
-            If pTreeView = 3 Then
+            If pTreeView = BExOpenGlobals.gcTreeViewFavorites Then
                 lMsgBoxResult = MsgBox(BExTextPool.R3Text("ID_OS30_MSG_DELETE_FAVORITES_QUESTION", "Do you want to remove the marked object from your Favorites?"), MsgBoxStyle.YesNo, BExTextPool.R3Text("ID_OS30_MSG_DELETE_FAVORITES", "Remove Object from Favorites"))
-            ElseIf pTreeView = 2 Then
+            ElseIf pTreeView = BExOpenGlobals.gcTreeViewRoles Then
                 lMsgBoxResult = MsgBox(BExTextPool.R3Text("ID_OS30_MSG_DELETE_OBJECT_QUESTION", "Do you want to remove the marked object from your Roles?"), MsgBoxStyle.YesNo, BExTextPool.R3Text("ID_OS30_MSG_DELETE_OBJECT", "Remove Object from Roles"))
             End If
 
@@ -2193,19 +2193,19 @@ Friend Class BExOpenCtrl
         ' cleared and they refetch on their next visit. The current tree keeps its flag
         ' because its node was already removed locally. A delete from the search tree (1)
         ' clears no flag.
-        If pTreeView = 4 Then
+        If pTreeView = BExOpenGlobals.gcTreeViewInfoAreas Then
             pHistoryLoaded = False
             pFavoritesLoaded = False
             pRolesLoaded = False
-        ElseIf pTreeView = 0 Then
+        ElseIf pTreeView = BExOpenGlobals.gcTreeViewHistory Then
             pInfoAreasLoaded = False
             pFavoritesLoaded = False
             pRolesLoaded = False
-        ElseIf pTreeView = 2 Then
+        ElseIf pTreeView = BExOpenGlobals.gcTreeViewRoles Then
             pHistoryLoaded = False
             pFavoritesLoaded = False
             pInfoAreasLoaded = False
-        ElseIf pTreeView = 3 Then
+        ElseIf pTreeView = BExOpenGlobals.gcTreeViewFavorites Then
             pHistoryLoaded = False
             pRolesLoaded = False
             pInfoAreasLoaded = False

@@ -196,7 +196,7 @@ Partial Friend Class BExOpenForm
                 Else
                     ' More than one match: the result list replaces the tree view and nothing
                     ' is returned yet.
-                    ocxOpenCtrl.ShowFoundNodes(tNodes, 1)
+                    ocxOpenCtrl.ShowFoundNodes(tNodes, BExOpenGlobals.gcTreeViewSearch)
                     lblView.Text = BExTextPool.R3Text("ID_OS30_CAP_SEARCH_RESULT", "Search Result")
                 End If
             Else
