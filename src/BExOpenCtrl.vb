@@ -700,7 +700,7 @@ Friend Class BExOpenCtrl
 
         If eSuccessful <> 0 Then Exit Sub
         lRSZW_IPAR_OOBJGET = New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
-        lRSZW_IPAR_OOBJGET.OBJVIEW = "05"
+        lRSZW_IPAR_OOBJGET.OBJVIEW = BExOpenGlobals.gcObjViewProps
         lRSZW_IPAR_OOBJGET.OBJTYPE = pObjectType
         itObject.Add(lRSZW_IPAR_OOBJGET)
 
@@ -1216,7 +1216,7 @@ Friend Class BExOpenCtrl
 
         lRSZW_IPAR_OOBJGET = New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
         itObject.Add(lRSZW_IPAR_OOBJGET)
-        lRSZW_IPAR_OOBJGET.OBJVIEW = "04"
+        lRSZW_IPAR_OOBJGET.OBJVIEW = BExOpenGlobals.gcObjViewRoles
         lRSZW_IPAR_OOBJGET.OBJTYPE = pObjectType
         ' OPEN_MODE is "X" only when opening without the changeable-only restriction. Save
         ' mode and changeable-only both send an empty value. The same rule is repeated in
@@ -1430,9 +1430,9 @@ Friend Class BExOpenCtrl
         ' Children are requested with the same view code that the initial load of the tree
         ' used: 04 as in DisplayRoles, 06 as in DisplayFolders.
         If pTreeView = BExOpenGlobals.gcTreeViewRoles Then
-            lRSZW_IPAR_OOBJGET.OBJVIEW = "04"
+            lRSZW_IPAR_OOBJGET.OBJVIEW = BExOpenGlobals.gcObjViewRoles
         ElseIf pTreeView = BExOpenGlobals.gcTreeViewInfoAreas Then
-            lRSZW_IPAR_OOBJGET.OBJVIEW = "06"
+            lRSZW_IPAR_OOBJGET.OBJVIEW = BExOpenGlobals.gcObjViewInfoAreas
         End If
 
         lNode = ocxTreeAr(pTreeView).NodesK(iNodeKey)
@@ -1503,7 +1503,7 @@ Friend Class BExOpenCtrl
 
         lRSZW_IPAR_OOBJGET = New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
         itObject.Add(lRSZW_IPAR_OOBJGET)
-        lRSZW_IPAR_OOBJGET.OBJVIEW = "06"
+        lRSZW_IPAR_OOBJGET.OBJVIEW = BExOpenGlobals.gcObjViewInfoAreas
         lRSZW_IPAR_OOBJGET.OBJTYPE = pObjectType
         If pOpenMode And (Not pShowChangeableOnly) Then
             lRSZW_IPAR_OOBJGET.OPEN_MODE = "X"
@@ -1564,7 +1564,7 @@ Friend Class BExOpenCtrl
 
         'define the tables for property
         lRSZW_IPAR_OOBJGET = New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
-        lRSZW_IPAR_OOBJGET.OBJVIEW = "01"
+        lRSZW_IPAR_OOBJGET.OBJVIEW = BExOpenGlobals.gcObjViewHistory
         lRSZW_IPAR_OOBJGET.OBJTYPE = pObjectType
 
         If pOpenMode And (Not pShowChangeableOnly) Then
@@ -1652,7 +1652,7 @@ Friend Class BExOpenCtrl
         etNodes = New com.sap.bi.et.Communication.RZX2.RSZW_TREENODESTable
 
         lRSZW_IPAR_OOBJGET = New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
-        lRSZW_IPAR_OOBJGET.OBJVIEW = "02"
+        lRSZW_IPAR_OOBJGET.OBJVIEW = BExOpenGlobals.gcObjViewFavorites
         lRSZW_IPAR_OOBJGET.OBJTYPE = pObjectType
 
         If pOpenMode And (Not pShowChangeableOnly) Then
@@ -1752,7 +1752,7 @@ Friend Class BExOpenCtrl
         ' Set up lRSZW_IPAR_OOBJGET parameters
         '----------------
         lRSZW_IPAR_OOBJGET = New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
-        lRSZW_IPAR_OOBJGET.OBJVIEW = "03"
+        lRSZW_IPAR_OOBJGET.OBJVIEW = BExOpenGlobals.gcObjViewSearch
         lRSZW_IPAR_OOBJGET.OBJTYPE = pObjectType
         lRSZW_IPAR_OOBJGET.SEARCH_STRING = iSearchParams.SearchString
         lRSZW_IPAR_OOBJGET.USERNAME = iSearchParams.Username
@@ -2322,7 +2322,7 @@ Friend Class BExOpenCtrl
         ' Read the Favorites Tree
         '-------------------------
         lRSZW_IPAR_OOBJGET = New com.sap.bi.et.Communication.RZX2.RSZW_IPAR_OOBJGET
-        lRSZW_IPAR_OOBJGET.OBJVIEW = IIf(iRoleItem, "04", "02")
+        lRSZW_IPAR_OOBJGET.OBJVIEW = IIf(iRoleItem, BExOpenGlobals.gcObjViewRoles, BExOpenGlobals.gcObjViewFavorites)
         lRSZW_IPAR_OOBJGET.OBJTYPE = pObjectType
         lRSZW_IPAR_OOBJGET.OPEN_MODE = ""
         itObject.Add(lRSZW_IPAR_OOBJGET)

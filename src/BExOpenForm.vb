@@ -253,7 +253,7 @@ Partial Friend Class BExOpenForm
         ocxOpenCtrl_Wait(True)
         Dim tParObjGet As New RZX2.RSZW_IPAR_OOBJGET
         With tParObjGet
-            .OBJVIEW = "03"
+            .OBJVIEW = BExOpenGlobals.gcObjViewSearch
             .OBJTYPE = pObjectType
             .SEARCH_STRING = gCtlSearchTxt
             .SEARCH_IN_TEXT = "X"

@@ -135,7 +135,7 @@ Friend Class RolesTreeForm
 
         lNode = RolesTree.NodesK(iNodeKey)
         lIOBJGET_Line = New RZX2.RSZW_IPAR_OOBJGET
-        lIOBJGET_Line.OBJVIEW = "04"
+        lIOBJGET_Line.OBJVIEW = BExOpenGlobals.gcObjViewRoles
         lIOBJGET_Line.OBJTYPE = pObjectType
         ' The open-mode flag is "X" only when opening without the changeable-only restriction.
         ' Otherwise it is empty.
