@@ -15,8 +15,8 @@ Public Class BExLocalOpenSaveDialogConstants
 	Friend Const ButtonCreatePressed As String = "03"
 
 	''' <summary>
-	''' Results stored in DeleteQuestionForm.OKCode. 0 is also the default of a Short, so a code
-	''' that was never set reads as cOkClicked.
+	''' Results stored in the dialogs' OKCode. 0 is also the default of a Short, so a code that
+	''' was never set reads as cOkClicked.
 	''' </summary>
 	Friend Const cOkClicked As Short = 0
 	Friend Const cCancelClicked As Short = 1

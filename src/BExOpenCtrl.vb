@@ -1714,7 +1714,7 @@ Friend Class BExOpenCtrl
         ' Modal dialog
         pSearchDlg.ShowDialog()
 
-        If pSearchDlg.OKCode = 0 Then 'OK state
+        If pSearchDlg.OKCode = BExLocalOpenSaveDialogConstants.cOkClicked Then 'OK state
             lSearchParams = pSearchDlg.SearchParams
             DoSearch(lSearchParams)
             ' Technical names are switched on when the search ran by technical name.
@@ -1930,7 +1930,7 @@ Friend Class BExOpenCtrl
                 lIntOKCode = lDeleteDialogForm.OKCode
 
                 ' OKCode 1 means cancel: nothing is deleted and no tree is reloaded.
-                If lIntOKCode = 1 Then
+                If lIntOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked Then
                     lDeleteDialogForm.Dispose()
                     Exit Sub
                 End If
@@ -2358,7 +2358,7 @@ Friend Class BExOpenCtrl
         lFavoritesTree.ShowDialog()
 
         ' OKCode 1 means the user cancelled, and no favorite is created.
-        If lFavoritesTree.OKCode = 1 Then
+        If lFavoritesTree.OKCode = BExLocalOpenSaveDialogConstants.cCancelClicked Then
             lFavoritesTree.Dispose() ' User cancels
             Exit Sub
         End If

@@ -10,7 +10,7 @@ Partial Friend Class BExOpenForm
     Private pSelectedItem As IOpenedObject
     Private pManualInput As Boolean
     Private gCtlSearchTxt As String
-    Private pOKCode As Short = 2
+    Private pOKCode As Short = BExLocalOpenSaveDialogConstants.cOkInitial
     Private pObjectType As String
     Private pEnableChange As Boolean
     Private pEnableDisplay As Boolean
@@ -146,7 +146,7 @@ Partial Friend Class BExOpenForm
         pSelectedItem.text = ""
         pClickedButton = ""
         InitSelectedItem()
-        pOKCode = 1
+        pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
         Me.Hide()
         ' Lets the hide take effect before control returns to the caller.
         System.Windows.Forms.Application.DoEvents()
@@ -206,7 +206,7 @@ Partial Friend Class BExOpenForm
             ocxOpenCtrl_Wait(False)
         End If
         ' A click that ends nothing leaves no Change or Display code for a later Open.
-        If pOKCode <> 0 Then pClickedButton = "00"
+        If pOKCode <> BExLocalOpenSaveDialogConstants.cOkClicked Then pClickedButton = BExLocalOpenSaveDialogConstants.NoButtonPressed
     End Sub
 
 
@@ -230,7 +230,7 @@ Partial Friend Class BExOpenForm
         SaveInHistory()
         ' 0 tells the caller an object was accepted; 1 means cancelled; 2 means no choice made
         ' yet.
-        pOKCode = 0
+        pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
         ocxOpenCtrl_Wait(False)
         Me.Hide()
         System.Windows.Forms.Application.DoEvents()
@@ -283,8 +283,8 @@ Partial Friend Class BExOpenForm
     Private Sub BExOpenForm_Closing(ByVal eventSender As Object, ByVal iEventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Still 2 means no button ended the dialog, so closing by the window's X is reported
         ' as a cancel.
-        If pOKCode = 2 Then
-            pOKCode = 1 'Form was closed by Windows-Close (x) instead of COMMAND_BUTTONs
+        If pOKCode = BExLocalOpenSaveDialogConstants.cOkInitial Then
+            pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked 'Form was closed by Windows-Close (x) instead of COMMAND_BUTTONs
         End If
     End Sub
 
@@ -486,9 +486,9 @@ Partial Friend Class BExOpenForm
         DisableButtons()
         ' OK stays disabled until the search text is non-blank.
         cmdOK.Enabled = False
-        ' "00" means plain open. Change, display and new set "01", "02" and "03"; cancel sets
+        ' "00" means plain open. Display, change and new set "01", "02" and "03"; cancel sets
         ' an empty string.
-        pClickedButton = "00"
+        pClickedButton = BExLocalOpenSaveDialogConstants.NoButtonPressed
         ' AL objects cannot be searched, so the toolbar and search box are hidden.
         If pObjectType = "AL" Then
             ocxToolbar.Visible = False
@@ -598,13 +598,13 @@ Partial Friend Class BExOpenForm
             End If
 
         ElseIf iEventArgs.Button Is TBB_CHANGE Then
-            pClickedButton = "02"
+            pClickedButton = BExLocalOpenSaveDialogConstants.ButtonChangePressed
             cmdOK_Click(cmdOK, New System.EventArgs)
         ElseIf iEventArgs.Button Is TBB_DISPLAY Then
-            pClickedButton = "01"
+            pClickedButton = BExLocalOpenSaveDialogConstants.ButtonDisplayPressed
             cmdOK_Click(cmdOK, New System.EventArgs)
         ElseIf iEventArgs.Button Is TBB_NEW Then
-            pClickedButton = "03" 'signal cancel with script "create" hot spot
+            pClickedButton = BExLocalOpenSaveDialogConstants.ButtonCreatePressed 'signal cancel with script "create" hot spot
             NewClicked()
         ElseIf iEventArgs.Button Is TBB_DELETE Then
             ' Selection and text are cleared only when the delete reports success.
@@ -627,8 +627,8 @@ Partial Friend Class BExOpenForm
     ''' </summary>
     Private Sub NewClicked()
         finishOkClick()
-        pClickedButton = "03"
-        pOKCode = 0
+        pClickedButton = BExLocalOpenSaveDialogConstants.ButtonCreatePressed
+        pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
     End Sub
 
     Private Sub showProperties(ByVal iFlag As Boolean)

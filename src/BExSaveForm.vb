@@ -23,7 +23,7 @@ Partial Friend Class BExSaveForm
 	''' Dialog result: 2 while the dialog is open and undecided, 1 after cancel or close, 0
 	''' after a confirmed save. Load and init reset it to 2.
 	''' </summary>
-	Private pOKCode As Short = 2
+	Private pOKCode As Short = BExLocalOpenSaveDialogConstants.cOkInitial
 	Private pNewObject As Boolean
 	Private pShowFavorites As Boolean
 
@@ -131,7 +131,7 @@ Partial Friend Class BExSaveForm
 		pSavedObject.Node = ""
 		pSavedObject.Role = ""
 		pSavedObject.Overwritten = False
-		pOKCode = 1
+		pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
 		Me.Hide()
 		System.Windows.Forms.Application.DoEvents()
 	End Sub 'cmdCancel_Click
@@ -161,7 +161,7 @@ Partial Friend Class BExSaveForm
 		End If
 
 		If lOK Then
-			pOKCode = 0
+			pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
 			' Entries go into the input histories only after a successful check, not for
 			' rejected or cancelled attempts.
 			ctlDescription.HistorySaveToHistory()
@@ -295,7 +295,7 @@ Partial Friend Class BExSaveForm
 	End Sub
 
 	Private Sub BExSaveForm_Load(ByVal iEventSender As System.Object, ByVal iEventArgs As System.EventArgs) Handles MyBase.Load
-		pOKCode = 2
+		pOKCode = BExLocalOpenSaveDialogConstants.cOkInitial
 		ctlTechname.RestrictionMode = BExControls.IBExBCRestriction.BExBCRestrictionMode.History
 		ctlTechname.RegKeyAppKey = "OSxxx"
 		ctlTechname.RegKeyValueKey = "TEMPL"
@@ -303,7 +303,7 @@ Partial Friend Class BExSaveForm
 	End Sub
 
 	Public Sub init()
-		pOKCode = 2
+		pOKCode = BExLocalOpenSaveDialogConstants.cOkInitial
 		' A new SavedObject is created on every init, before the first folder is selected below.
 		' Cancel, Save and Closing write to it without a Nothing check, so they rely on this step.
 		pSavedObject = New SavedObject
@@ -339,7 +339,7 @@ Partial Friend Class BExSaveForm
 			ocxToolbar.Visible = False
 		End If
 
-		pClickedButton = "00"
+		pClickedButton = BExLocalOpenSaveDialogConstants.NoButtonPressed
 
 		If pTitle = "" Then
 			Me.Text = BExTextPool.R3Text("ID_OS30_BEX_SAVE", "BEx Save")
@@ -401,8 +401,8 @@ Partial Friend Class BExSaveForm
 
 		' Closing the window while still undecided counts as a cancel, so the caller gets
 		' OKCode 1 and an emptied SavedObject, as with the Cancel button.
-		If pOKCode = 2 Then
-			pOKCode = 1
+		If pOKCode = BExLocalOpenSaveDialogConstants.cOkInitial Then
+			pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
 			pSavedObject.text = ""
 			pSavedObject.TreeID = ""
 			pSavedObject.Techname = ""
@@ -514,7 +514,7 @@ Partial Friend Class BExSaveForm
 		lText = lFolderNameForm.ctlFolderName.Text
 		lFolderNameForm.Dispose()
 		' FolderNameForm reports 1 for cancel; in that case no server call is made.
-		If lOKCode = 1 Then ' cancel
+		If lOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked Then ' cancel
 			Exit Sub
 		End If
 

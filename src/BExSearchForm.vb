@@ -140,7 +140,7 @@ Friend Class BExSearchForm
 		edtInfoCube.HistorySaveToHistory()
 		
 		' OKCode 0 means search and 1 means cancel; the caller reads it after the form closes.
-		pOKCode = 0
+		pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
 		Call HideForm()
 		' DoEvents lets pending window messages run before control returns to the caller.
 		System.Windows.Forms.Application.DoEvents()
@@ -161,7 +161,7 @@ Friend Class BExSearchForm
 	End Sub
 	
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
-		pOKCode = 1
+		pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
 		Call HideForm()
 		System.Windows.Forms.Application.DoEvents()
 	End Sub		

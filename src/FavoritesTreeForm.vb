@@ -58,7 +58,7 @@ Partial Friend Class FavoritesTreeForm
 
         ' Closing a modal dialog keeps the form alive, so the caller can still read OKCode and
         ' SelectedNodeUID (Mono leaves the caller disabled after Hide).
-        pOKCode = 1
+        pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
         Close()
         System.Windows.Forms.Application.DoEvents()
 
@@ -73,7 +73,7 @@ Partial Friend Class FavoritesTreeForm
                 ByVal eventArgs As System.EventArgs) _
                 Handles cmdOK.Click
 
-        pOKCode = 0
+        pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
         Close()
         System.Windows.Forms.Application.DoEvents()
 
@@ -118,7 +118,7 @@ Partial Friend Class FavoritesTreeForm
         lFolderName = lNewFolderDialog.ctlFolderName.Text
         lNewFolderDialog.Dispose()
         ' An OKCode of 1 from the name dialog leaves without any server call.
-        If lNewFolderDialog.OKCode = 1 Then Exit Sub
+        If lNewFolderDialog.OKCode = BExLocalOpenSaveDialogConstants.cCancelClicked Then Exit Sub
 
         NodeProperties = New RZX2.RZX2_IPAR_NODE_PROPERTIES
         With NodeProperties
@@ -238,7 +238,7 @@ Partial Friend Class FavoritesTreeForm
 
         ' OKCode values: 0 means OK, 1 means Cancel, and 2 means still open. Closing the window
         ' any other way turns 2 into 1 in FavoritesTreeForm_Closing.
-        pOKCode = 2
+        pOKCode = BExLocalOpenSaveDialogConstants.cOkInitial
 
         InitToolbar()
         ' Redrawing is suspended for the bulk load and turned back on at the end of Init.
@@ -309,8 +309,8 @@ Partial Friend Class FavoritesTreeForm
 
         ' Only the still-open state is mapped to Cancel, so a code already set by OK or Cancel
         ' survives the close.
-        If pOKCode = 2 Then
-            pOKCode = 1
+        If pOKCode = BExLocalOpenSaveDialogConstants.cOkInitial Then
+            pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
         End If
     End Sub
 

@@ -9,7 +9,7 @@ Friend Class FolderNameForm
 	''' <summary>
 	''' Set to 0 by OK and 1 by Cancel. It starts at 1, so closing the window counts as Cancel.
 	''' </summary>
-	Private pOKCode As Short = 1 'Contains the code for the button pressed by the user
+	Private pOKCode As Short = BExLocalOpenSaveDialogConstants.cCancelClicked 'Contains the code for the button pressed by the user
 	
 	Public Property GlobalData() As BExGlobal
 		Get
@@ -27,7 +27,7 @@ Friend Class FolderNameForm
 	
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
 		
-		pOKCode = 1
+		pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
 		' Closing a modal dialog leaves the form undisposed, so OKCode and ctlFolderName stay
 		' readable afterwards (Mono leaves the caller disabled after Hide).
 		Me.Close()
@@ -45,7 +45,7 @@ Friend Class FolderNameForm
 			Exit Sub
 		End If
 		
-		pOKCode = 0
+		pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
 		Me.Close()
 		Application.DoEvents()
 		

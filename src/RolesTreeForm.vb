@@ -53,7 +53,7 @@ Friend Class RolesTreeForm
     ''' <summary>
     ''' Set to 0 by OK and 1 by Cancel. It starts at 1, so closing the window counts as Cancel.
     ''' </summary>
-    Private pOKCode As Short = 1
+    Private pOKCode As Short = BExLocalOpenSaveDialogConstants.cCancelClicked
     Public ReadOnly Property OKCode() As Short
         Get
             Return pOKCode
@@ -100,7 +100,7 @@ Friend Class RolesTreeForm
     Private Sub cmdOK_Click(ByVal iEventSender As Object, ByVal iEventArgs As EventArgs) Handles cmdOK.Click
 
         Wait(False)
-        pOKCode = 0
+        pOKCode = BExLocalOpenSaveDialogConstants.cOkClicked
         Me.Close()
         System.Windows.Forms.Application.DoEvents()
 
@@ -109,7 +109,7 @@ Friend Class RolesTreeForm
 
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
 
-        pOKCode = 1
+        pOKCode = BExLocalOpenSaveDialogConstants.cCancelClicked
         Me.Close()
         System.Windows.Forms.Application.DoEvents()
 
