@@ -223,20 +223,20 @@ Friend Class BExSearchForm
 		Call InitTexts()
 		
 		cmbUserEdit.Items.Clear()
-		cmbUserEdit.Items.Add(CStr(BExTextPool.R3Text ("ID_OS30_DROPBOX_CREATED" , "Created")))
-		cmbUserEdit.Items.Add(CStr(BExTextPool.R3Text ("ID_OS30_DROPBOX_MODIFIED" , "Last Modified")))
-		cmbUserEdit.Items.Add(CStr(BExTextPool.R3Text ("ID_OS30_DROPBOX_CREATED_MODIFIED" , "Created or Last Modified")))
+		cmbUserEdit.Items.Add(BExTextPool.R3Text ("ID_OS30_DROPBOX_CREATED" , "Created"))
+		cmbUserEdit.Items.Add(BExTextPool.R3Text ("ID_OS30_DROPBOX_MODIFIED" , "Last Modified"))
+		cmbUserEdit.Items.Add(BExTextPool.R3Text ("ID_OS30_DROPBOX_CREATED_MODIFIED" , "Created or Last Modified"))
 		cmbUserEdit.SelectedIndex = 2
 		
 		'time time interval combobox
 		cmbTimeInterval.Items.Clear()
-		cmbTimeInterval.Items.Add(CStr(BExTextPool.R3Text ("ID_OS30_DROPBOX_TODAY" , "Today")))
-		cmbTimeInterval.Items.Add(CStr(BExTextPool.R3Text ("ID_OS30_DROPBOX_YESTERDAY" , "Yesterday")))
-		cmbTimeInterval.Items.Add(CStr(BExTextPool.R3Text ("ID_OS30_DROPBOX_YESTERDAYTODAY" , "Today or Yesterday")))
-		cmbTimeInterval.Items.Add(CStr(BExTextPool.R3Text ("ID_OS30_DROPBOX_7DAYS" , "Last 7 days")))
-		cmbTimeInterval.Items.Add(CStr(BExTextPool.R3Text ("ID_OS30_DROPBOX_30DAYS" , "Last 30 days")))
-		cmbTimeInterval.Items.Add(CStr(BExTextPool.R3Text ("ID_OS30_DROPBOX_90DAYS" , "Last 90 days")))
-		cmbTimeInterval.Items.Add(CStr(BExTextPool.R3Text ("ID_OS30_DROPBOX_365DAYS" , "Last 365 days")))
+		cmbTimeInterval.Items.Add(BExTextPool.R3Text ("ID_OS30_DROPBOX_TODAY" , "Today"))
+		cmbTimeInterval.Items.Add(BExTextPool.R3Text ("ID_OS30_DROPBOX_YESTERDAY" , "Yesterday"))
+		cmbTimeInterval.Items.Add(BExTextPool.R3Text ("ID_OS30_DROPBOX_YESTERDAYTODAY" , "Today or Yesterday"))
+		cmbTimeInterval.Items.Add(BExTextPool.R3Text ("ID_OS30_DROPBOX_7DAYS" , "Last 7 days"))
+		cmbTimeInterval.Items.Add(BExTextPool.R3Text ("ID_OS30_DROPBOX_30DAYS" , "Last 30 days"))
+		cmbTimeInterval.Items.Add(BExTextPool.R3Text ("ID_OS30_DROPBOX_90DAYS" , "Last 90 days"))
+		cmbTimeInterval.Items.Add(BExTextPool.R3Text ("ID_OS30_DROPBOX_365DAYS" , "Last 365 days"))
 		' Setting SelectedIndex raises SelectedIndexChanged, which checks rdbTimeInterval. The
 		' rdbAllTime assignment below must stay after this line so the dialog still opens with
 		' no time restriction.
@@ -275,7 +275,7 @@ Friend Class BExSearchForm
 		' Only "VW" relabels the controls; other types keep the designer texts.
 		Select Case pObjectType
 			Case "QU", "DP"
-				Me.Text 					= CStr(BExTextPool.R3Text("ID_OS30_CAP_SEARCH_FORM","Search for Queries")) 'set correct form title for search form
+				Me.Text 					= BExTextPool.R3Text("ID_OS30_CAP_SEARCH_FORM","Search for Queries") 'set correct form title for search form
 			Case "VW"
          lblSearchString.Text = BExTextPool.R3Text("ID_OS30_CAP_SEARCH_STRING", "Search String")
          lblSearchIn.Text = BExTextPool.R3Text("ID_OS30_CAP_SEARCH_IN", "Search in")
