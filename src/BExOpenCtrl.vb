@@ -302,7 +302,7 @@ Friend Class BExOpenCtrl
         '       iTechname - Technical name of the query
         'iInfoCube - InfoCube of the query.
         '****************************************************************************************************
-        GetQueryURL = URLBase & "TEMPLATE_ID=0PUBLISHING_TEMPLATE&INFOCUBE=" & iInfocube & "&QUERY=" & iTechname
+        GetQueryURL = URLBase & "TEMPLATE_ID=" & gcSaveViewTmplName & "&INFOCUBE=" & iInfocube & "&QUERY=" & iTechname
     End Function
 
     ''' <summary>
