@@ -494,12 +494,10 @@ Public Class BExSaveDialog
         pShowFavorites = True
         pSaveForm.Close()
         If Not pParent Is Nothing Then
-            If Not pParent Is Nothing Then
-                If TypeOf pParent Is Windows.Forms.Form Then
-                    DirectCast(pParent, Windows.Forms.Form).Cursor = lSavedCursor
-                ElseIf TypeOf pParent Is Windows.Forms.UserControl Then
-                    DirectCast(pParent, Windows.Forms.UserControl).Cursor = lSavedCursor
-                End If
+            If TypeOf pParent Is Windows.Forms.Form Then
+                DirectCast(pParent, Windows.Forms.Form).Cursor = lSavedCursor
+            ElseIf TypeOf pParent Is Windows.Forms.UserControl Then
+                DirectCast(pParent, Windows.Forms.UserControl).Cursor = lSavedCursor
             End If
         End If
 
