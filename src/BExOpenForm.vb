@@ -552,7 +552,6 @@ Partial Friend Class BExOpenForm
         TBB_SHOW_TECHNAME.ToolTipText = BExTextPool.R3Text("ID_OS30_TT_SHOW_TECHNAME", "Technical name on/off")
         TBB_SHOW_PROPERTIES.ImageIndex = BExImageServices.SAPImageListIndexByKey("ICON_ICON_LIST")
         TBB_SHOW_PROPERTIES.ToolTipText = BExTextPool.R3Text("ID_OS30_TT_SHOW_PROPS", "Properties on/off")
-        TBB_DELETE.ImageIndex = BExImageServices.SAPImageListIndexByKey("ICON_DELETE")
 
     End Sub
 
