@@ -17,12 +17,13 @@ Friend Module UI
         Dim lDone As Boolean
         Dim lError As Exception = Nothing
         Dim lActive As New Stack(Of Integer)
+        Dim lActivated As New HashSet(Of Form)
         Dim lStart As Action = Nothing
         ' Each tick starts the next timer before its step, so while a step waits on a modal
         ' dialog or message box that it opened, the next steps can answer it; otherwise a step
         ' waits for the one before it to finish. Under Mono, ticks also run while a dialog's window
         ' is being shown (inside its Visible setter, before its message loop), where closing it
-        ' is lost; such a tick does no step.
+        ' is lost; such a tick does no step, nor does one before the new dialog was first activated.
         lStart = Sub()
                      Dim lTimer As New Timer With {.Interval = 50}
                      AddHandler lTimer.Tick,
@@ -41,6 +42,10 @@ Friend Module UI
                              Dim lCalls As List(Of String) = New StackTrace().GetFrames().Select(Function(f) f.GetMethod.Name).ToList()
                              Dim lShowing As Integer = lCalls.IndexOf("SetVisibleCore")
                              If lShowing >= 0 AndAlso (lCalls.IndexOf("RunLoop") < 0 OrElse lShowing < lCalls.IndexOf("RunLoop")) Then Return
+                             ' A dialog that the window manager has not yet activated loses a close.
+                             If Form.ActiveForm IsNot Nothing Then lActivated.Add(Form.ActiveForm)
+                             Dim lTop As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible And f.Modal)
+                             If lTop IsNot Nothing AndAlso Not lActivated.Contains(lTop) Then Return
                              If lIndex >= iSteps.Length OrElse (lActive.Count > 0 AndAlso lActive.Peek() >= ModalCount() AndAlso Not mInMenu) Then Return
                              Dim lStep As Integer = lIndex
                              lActive.Push(ModalCount())
